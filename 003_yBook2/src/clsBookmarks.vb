@@ -42,7 +42,7 @@ Public Class clsBookmarks
 
       If Filename <> vbNullString Then
         ' This only updates memory; SaveBookmarks must be called to persist it.
-        cBookmarks.sSet(Filename, FileLocation)
+        cBookmarks.sSet(Replace$(Filename, ",", vbNullString), FileLocation)
       End If
 
     Catch ex As Exception

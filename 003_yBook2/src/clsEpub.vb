@@ -262,7 +262,7 @@ End Class
 ''' </summary>
 ''' <remarks></remarks>
 Public Class clsPageSettings
-    Public Borders As LibLorbetoWin.SJLex.clsBorders
+    Public Borders As SJLex.clsBorders
     Public SearchString As String
     ' for PDb files with multiple files - displays images from this file in the first possible page
     Public ImagesFor As Short

@@ -448,7 +448,7 @@ Friend Class clsPDBConv
                         Throw New Exception("Decompress failed on chunk " & LoopC & " of " & NumRecs)
                     End If
                 Else
-                    ConvertedString = cHtml.ByteArrayToString(aTextChunk)
+                    ConvertedString &= cHtml.ByteArrayToString(aTextChunk)
                 End If
             Next LoopC
 

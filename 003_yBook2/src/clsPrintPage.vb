@@ -1,6 +1,6 @@
 Imports LibLorbetoWin
 Imports LibLorbetoWin.Globals
-Imports LibLorbetoWin.SJLex
+Imports SJLex
 
 ''' <summary>
 ''' Draws one laid-out page of sentences, plus its page number, onto a bitmap.

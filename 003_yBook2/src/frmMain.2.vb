@@ -91,7 +91,7 @@ Partial Friend Class frmMain
         End If
     End Sub
 
-    Sub mnuMyBooks_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Sub mnuMyBooks_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem33.Click
 
         ' The form is created once and reused for later openings.
         If MyBooks Is Nothing Then
@@ -239,7 +239,7 @@ Partial Friend Class frmMain
 
     End Sub
 
-    Sub mnuGetSearchTerm_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Sub mnuGetSearchTerm_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem17.Click
 
         GetSearchTerm()
 

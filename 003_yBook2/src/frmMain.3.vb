@@ -5,7 +5,7 @@ Imports LibLorbeto
 Imports LibLorbetoWin
 Imports LibLorbetoWin.Globals
 Imports System.Runtime.InteropServices
-Imports LibLorbetoWin.SJLex
+Imports SJLex
 Imports LibLorbetoWin.App
 
 Partial Friend Class frmMain
@@ -277,6 +277,7 @@ Partial Friend Class frmMain
 
 					If Zip = True Then
 						UnzipFile(ZipFile, TempFolder, cFile.FileOnly(Filename))
+						Filename = IO.Path.Combine(TempFolder, cFile.FileOnly(Filename))
 					Else
 						UnrarFile(ZipFile, TempFolder, cFile.FileOnly(Filename))
 					End If
@@ -420,10 +421,10 @@ Partial Friend Class frmMain
 					cLex.TextToLex(FileString)
 
 					WordCount = cLex.WordCount
-					UpdateWindowTitle()
 
 					FileLoaded = True
 					CurrentFilename = Filename
+					UpdateWindowTitle()
 
 					' When the book came from the command line, the status stays up to show the
 					' reindex.

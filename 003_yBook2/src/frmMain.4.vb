@@ -1,7 +1,7 @@
 Option Explicit On
 Imports LibLorbetoWin
 Imports LibLorbetoWin.Globals
-Imports LibLorbetoWin.SJLex
+Imports SJLex
 Imports LibLorbeto
 Imports System.IO
 
@@ -390,11 +390,11 @@ ErrHandler:
         Resume Next
     End Sub
 
-    Public Sub mnuGoto_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Public Sub mnuGoto_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem20.Click
         GotoPage()
     End Sub
 
-    Public Sub mnuHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Public Sub mnuHelp_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tsmHelp.Click
         Help()
     End Sub
 
@@ -411,7 +411,7 @@ ErrHandler:
         DrawPages()
     End Sub
 
-    Public Sub mnuReadFromClipboard_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Public Sub mnuReadFromClipboard_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tsmReadFromClipboard.Click
         Dim sFile As String
         Dim r As Random
         On Error GoTo ErrHandler
@@ -558,8 +558,12 @@ ErrHandler:
 
     Private Function Search(ByVal SearchTerm As String, ByVal Forwards As Boolean) As Boolean
         On Error GoTo ErrHandler
+        Dim LexText As New System.Text.StringBuilder
         cSubs.BusyMouse()
         RedShape()
+        For Each p As SJLex.clsPage In cLex
+            LexText.Append(p.Text())
+        Next
         If Forwards Then
             Search = True
             MatchPage = CurrentPage + 1
@@ -568,14 +572,15 @@ ErrHandler:
                     Search = False
                     Exit Do
                 End If
-                ' Both strings are upper-cased so matching ignores case. InStr returns 0 when
-                ' nothing is found, and an index outside PageIndex raises error 9, which the
-                ' handler turns into MatchPage = -1 before resuming at the next line.
-                MatchPage = cLex.PageIndex(InStr(cLex.PageIndex(MatchPage), UCase(FileString), UCase(SearchTerm)))
-                If MatchPage = -1 Then
+                ' Both strings are upper-cased so matching ignores case. The search starts at the
+                ' first character of page MatchPage in the laid-out text, whose character
+                ' positions are the ones PageIndex knows; InStr gives 0 when nothing is found.
+                MatchPos = InStr(cLex.Page(MatchPage - 1).CharLast + 1, UCase(LexText.ToString), UCase(SearchTerm))
+                If MatchPos = 0 Then
                     Search = False
                     Exit Do
                 End If
+                MatchPage = cLex.PageIndex(MatchPos)
                 ' A hit on the page already shown does not count, so step one page on and search
                 ' again.
                 If MatchPage <> CurrentPage Then Exit Do
@@ -586,15 +591,17 @@ ErrHandler:
             Search = True
             MatchPage = CurrentPage - 1
             Do
-                If MatchPage = 0 Then
+                If MatchPage <= 0 Then
                     Search = False
                     Exit Do
                 End If
-                MatchPage = cLex.PageIndex(InStrRev(UCase(FileString), UCase(SearchTerm), cLex.PageIndex(MatchPage)))
-                If MatchPage = -1 Then
+                ' Searching backwards from the last character of page MatchPage.
+                MatchPos = InStrRev(UCase(LexText.ToString), UCase(SearchTerm), cLex.Page(MatchPage).CharLast)
+                If MatchPos = 0 Then
                     Search = False
                     Exit Do
                 End If
+                MatchPage = cLex.PageIndex(MatchPos)
                 If MatchPage <> CurrentPage Then Exit Do
                 MatchPage -= 1
             Loop
@@ -605,7 +612,7 @@ ErrHandler:
         If Not Search Then MsgBox(cLang.GetTranslation("No more matches"))
         Exit Function
 ErrHandler:
-        ' Only error 9 is handled here; setting MatchPage to -1 makes the loop end as no match.
+        ' Only error 9 is handled here: MatchPage is set to -1 and the search goes on at the next line.
         If Err.Number = 9 Then
             MatchPage = -1
             Resume Next
@@ -755,7 +762,7 @@ ErrHandler:
 
     Private Sub DrawTitlePage()
         On Error GoTo ErrHandler
-        Me.Text = "yBook2 by Northwind Press"
+        UpdateWindowTitle()
 
         ClearPage(ePages.Left)
         ClearPage(ePages.Right)

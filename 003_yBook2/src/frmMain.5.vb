@@ -338,11 +338,11 @@ eh:
   Resume Next
 End Sub
 
-Public Sub mnuFindNext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+Public Sub mnuFindNext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem18.Click
   FindNext()
 End Sub
 
-Public Sub mnuFindPrevious_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+Public Sub mnuFindPrevious_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem19.Click
   FindPrev()
 End Sub
 
@@ -421,6 +421,10 @@ Private Sub SetupTexture()
       ' at 72 dpi drawn into a 96 dpi bitmap steps about 133 pixels.
       THeight = tmpSz.Height / ImageTile.VerticalResolution * NewImage.VerticalResolution
       TWidth = tmpSz.Width / ImageTile.HorizontalResolution * NewImage.HorizontalResolution
+      ' A bitmap that reports no resolution (0 dpi, as new bitmaps do under Mono) is drawn pixel
+      ' for pixel, so the tile steps by its pixel size.
+      If ImageTile.VerticalResolution = 0 Or NewImage.VerticalResolution = 0 Then THeight = tmpSz.Height
+      If ImageTile.HorizontalResolution = 0 Or NewImage.HorizontalResolution = 0 Then TWidth = tmpSz.Width
 
       ' A zero step would never advance TX or TY, so the tiling loops below would not end.
       If (THeight = 0 Or TWidth = 0) Then
@@ -540,7 +544,7 @@ Private Sub ShowAbout()
 End Sub
 
 Public Sub mnuEraseBookmarks_Click(eventSender As Object, eventArgs As EventArgs) Handles tsmEraseAllBookmarks.Click
-  MsgBox(cLang.GetTranslation("This will erase bookmarks for all files. Are you sure?"), MsgBoxStyle.YesNo)
+  If MsgBox(cLang.GetTranslation("This will erase bookmarks for all files. Are you sure?"), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then cBm.EraseAllBookmarks()
 End Sub
 
 Private Sub ResetCache()

@@ -244,7 +244,6 @@ Partial Class frmMain
         '
         'tsmExportImages
         '
-        Me.tsmExportImages.Enabled = False
         Me.tsmExportImages.Name = "tsmExportImages"
         Me.tsmExportImages.Size = New System.Drawing.Size(130, 26)
         Me.tsmExportImages.Text = "Images"
@@ -346,7 +345,6 @@ Partial Class frmMain
         'ToolStripMenuItem16
         '
         Me.ToolStripMenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem17, Me.ToolStripMenuItem18, Me.ToolStripMenuItem19, Me.ToolStripMenuItem20})
-        Me.ToolStripMenuItem16.Enabled = False
         Me.ToolStripMenuItem16.Name = "ToolStripMenuItem16"
         Me.ToolStripMenuItem16.Size = New System.Drawing.Size(301, 26)
         Me.ToolStripMenuItem16.Text = "Search"
@@ -425,7 +423,6 @@ Partial Class frmMain
         '
         'ToolStripMenuItem33
         '
-        Me.ToolStripMenuItem33.Enabled = False
         Me.ToolStripMenuItem33.Name = "ToolStripMenuItem33"
         Me.ToolStripMenuItem33.Size = New System.Drawing.Size(301, 26)
         Me.ToolStripMenuItem33.Text = "My Books"

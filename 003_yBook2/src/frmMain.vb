@@ -5,7 +5,7 @@ Imports System.ComponentModel
 Imports System.Threading
 Imports LibLorbeto
 Imports LibLorbetoWin
-Imports LibLorbetoWin.SJLex
+Imports SJLex
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frmMain

@@ -297,14 +297,15 @@ Errsub:
 
     End Sub
 
-    Private Sub ListFiles_ItemClick(ByVal Item As System.Windows.Forms.ListViewItem)
+    Private Sub ListFiles_ItemClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles ListFiles.ItemSelectionChanged
         ' A short delay means a quick run of clicks previews only the item focused when the timer
         ' fires.
         Me.TimerDisplayClicked.Interval = 250
         Me.TimerDisplayClicked.Enabled = True
     End Sub
 
-    Private Sub ListView1_ItemClick(ByVal Item As System.Windows.Forms.ListViewItem)
+    Private Sub ListView1_ItemClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles ListView1.ItemSelectionChanged
+        Dim Item As System.Windows.Forms.ListViewItem = eventArgs.Item
         ' This matches the extension text anywhere in the entry name.
         If cText.StringContains(Item.Text, ".jpg") Or cText.StringContains(Item.Text, ".gif") Then
             DisplayImage(Item)

@@ -1,0 +1,5 @@
+''' <summary>
+''' The progress window that clsShowStatus writes its lines on.
+''' </summary>
+Friend Class frmStatus
+End Class
