@@ -187,54 +187,7 @@ Partial Public Class clsLex
                         cWord.HasSpace = True
                     End If
 
-                    ' Opening tags style this word. Closing tags only change the state carried to
-                    ' later words, so a word ending in </B> is still bold.
-                    If strTemp.Contains("<") Or strTemp.Contains(">") Then
-                        If strTemp.Contains("<B>") Then
-                            cWord.Style = cWord.Style Or FontStyle.Bold
-                            strTemp = strTemp.Replace("<B>", "")
-                        End If
-
-                        If strTemp.Contains("<I>") Then
-                            cWord.Style = cWord.Style Or FontStyle.Italic
-                            strTemp = strTemp.Replace("<I>", "")
-                        End If
-
-                        If strTemp.Contains("<U>") Then
-                            cWord.Style = cWord.Style Or FontStyle.Underline
-                            strTemp = strTemp.Replace("<U>", "")
-                        End If
-
-                        If strTemp.Contains("<center>") Then
-                            cWord.Centered = True
-                            strTemp = strTemp.Replace("<center>", "")
-                        End If
-
-                        blnCentered = cWord.Centered
-                        cf = cWord.Style
-
-                        If strTemp.Contains("</B>") Then
-                            ' Xor flips the bit, so a closing tag for a style that is not open
-                            ' turns that style on for the words that follow.
-                            cf = cf Xor FontStyle.Bold
-                            strTemp = strTemp.Replace("</B>", "")
-                        End If
-
-                        If strTemp.Contains("</I>") Then
-                            cf = cf Xor FontStyle.Italic
-                            strTemp = strTemp.Replace("</I>", "")
-                        End If
-
-                        If strTemp.Contains("</U>") Then
-                            cf = cf Xor FontStyle.Underline
-                            strTemp = strTemp.Replace("</U>", "")
-                        End If
-
-                        If strTemp.Contains("</center>") Then
-                            blnCentered = False
-                            strTemp = strTemp.Replace("</center>", "")
-                        End If
-                    End If
+                    ReadMarkers(strTemp, cWord, cf, blnCentered)
 
                     ' Trimming a hyphenated word also drops any indent spaces and its trailing
                     ' space.
@@ -251,12 +204,13 @@ Partial Public Class clsLex
                 End If
             Loop While intEndPos <> -1
 
-            ' Text after the last separator becomes the final word, with the carried style. Empty
-            ' input yields one empty word.
+            ' Text after the last separator becomes the final word, with the carried style and its
+            ' own markers read. Empty input yields one empty word.
             strTemp = strText.Substring(intPos)
             cWord = New clsWord
             cWord.Style = cf
             cWord.Centered = blnCentered
+            ReadMarkers(strTemp, cWord, cf, blnCentered)
             cWord.Word = strTemp
             Me.colWords.Add(cWord)
 
@@ -266,6 +220,60 @@ Partial Public Class clsLex
             cLog.AddAction(ex, MethodBase.GetCurrentMethod)
         End Try
     End Function
+    ''' <summary>
+    ''' Reads the bold, italic, underline and centre markers in a word's text into the word and
+    ''' the state carried to later words, and takes them out of the text.
+    ''' </summary>
+    Private Sub ReadMarkers(ByRef strTemp As String, ByVal cWord As clsWord, ByRef cf As FontStyle, ByRef blnCentered As Boolean)
+        ' Opening tags style this word. Closing tags only change the state carried to
+        ' later words, so a word ending in </B> is still bold.
+        If strTemp.Contains("<") Or strTemp.Contains(">") Then
+            If strTemp.Contains("<B>") Then
+                cWord.Style = cWord.Style Or FontStyle.Bold
+                strTemp = strTemp.Replace("<B>", "")
+            End If
+
+            If strTemp.Contains("<I>") Then
+                cWord.Style = cWord.Style Or FontStyle.Italic
+                strTemp = strTemp.Replace("<I>", "")
+            End If
+
+            If strTemp.Contains("<U>") Then
+                cWord.Style = cWord.Style Or FontStyle.Underline
+                strTemp = strTemp.Replace("<U>", "")
+            End If
+
+            If strTemp.Contains("<center>") Then
+                cWord.Centered = True
+                strTemp = strTemp.Replace("<center>", "")
+            End If
+
+            blnCentered = cWord.Centered
+            cf = cWord.Style
+
+            If strTemp.Contains("</B>") Then
+                ' Xor flips the bit, so a closing tag for a style that is not open
+                ' turns that style on for the words that follow.
+                cf = cf Xor FontStyle.Bold
+                strTemp = strTemp.Replace("</B>", "")
+            End If
+
+            If strTemp.Contains("</I>") Then
+                cf = cf Xor FontStyle.Italic
+                strTemp = strTemp.Replace("</I>", "")
+            End If
+
+            If strTemp.Contains("</U>") Then
+                cf = cf Xor FontStyle.Underline
+                strTemp = strTemp.Replace("</U>", "")
+            End If
+
+            If strTemp.Contains("</center>") Then
+                blnCentered = False
+                strTemp = strTemp.Replace("</center>", "")
+            End If
+        End If
+    End Sub
     ''' <summary>
     ''' Blanks every numeric word whose value is one less than the next numeric word later in the
     ''' text. For 10, 11, 12 in reading order, 10 and 11 are blanked and 12 stays. Non-numeric words

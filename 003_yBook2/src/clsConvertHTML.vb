@@ -36,13 +36,14 @@ Class clsConvertHTML
     ''' HTML bold (b, strong), italic (i, em), underline (u) and centre tags and their closers
     ''' become the reader's markers, written escaped (&amp;lt;B&amp;gt;) so that StripHTMLF
     ''' leaves them and HTMLToCharF brings them back. Line ends in the source are spaces, as in
-    ''' HTML; paragraph, heading, list, row and line-break ends become a blank line, which
-    ''' clsConvertPara.Reformat turns into a paragraph end.
+    ''' HTML; centre, paragraph, heading, list, row and line-break ends become a blank line,
+    ''' which clsConvertPara.Reformat turns into a paragraph end.
     ''' </summary>
     Private Sub ConvertToyBook2Formatting(ByRef Html As String)
         Dim Markers(,) As String = {{"b|strong", "B"}, {"i|em", "I"}, {"u", "U"}, {"center", "center"}}
 
         Html = Text.RegularExpressions.Regex.Replace(Html, "\s*[\r\n]+\s*", " ")
+        Html = Text.RegularExpressions.Regex.Replace(Html, "</center>", "$0" & vbCrLf & vbCrLf, Text.RegularExpressions.RegexOptions.IgnoreCase)
 
         For i As Integer = 0 To Markers.GetUpperBound(0)
             Html = Text.RegularExpressions.Regex.Replace(Html, "<(/?)(?:" & Markers(i, 0) & ")(\s[^>]*)?>", "&lt;$1" & Markers(i, 1) & "&gt;", Text.RegularExpressions.RegexOptions.IgnoreCase)

@@ -448,7 +448,9 @@ Friend Class clsPDBConv
                         Throw New Exception("Decompress failed on chunk " & LoopC & " of " & NumRecs)
                     End If
                 Else
-                    ConvertedString &= cHtml.ByteArrayToString(aTextChunk)
+                    ' A chunk ends with the next record's first byte, which Decompress steps back
+                    ' over; here it is left out, but for the last record.
+                    ConvertedString &= Left(cHtml.ByteArrayToString(aTextChunk), Size - If(LoopC < NumRecs - 1, 1, 0))
                 End If
             Next LoopC
 
