@@ -147,6 +147,9 @@ Private Sub Reflow(Optional FirstTime As Boolean = False)
   ResetCache()
   RedShape()
   cDelay.DoEvents()
+  ' The new layout opens at the bookmark, so an open book's place is kept first; a book just
+  ' loaded opens at its stored one.
+  If Not FirstTime And FileLoaded Then SaveBookMark()
   LastBookmark()
   lblPageNum.ForeColor = RedInk
   Dim PSpacing As Single
