@@ -64,8 +64,9 @@ Partial Public Class clsLex
             ' At least one line per page, so that a page too short for a line still moves on.
             LinesPerPage = Math.Max(1, CInt(Math.Floor((PageSize.Height - Borders.Height) / Me.mvarLineHeight)))
 
+            ' No words give no pages: the reader then keeps its title page.
             Me.colPages.Clear()
-            cPage = Me.AddPage()
+            If Me.colWords.Count > 0 Then cPage = Me.AddPage()
             cSentence = New clsSentence
 
             For Each cWord In Me.colWords
