@@ -26,6 +26,9 @@ Public Class CustomScrollbar
 
     Public Sub New()
         SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.OptimizedDoubleBuffer Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw, True)
+        ' It never takes the focus, so the keys reach the control it scrolls.
+        SetStyle(ControlStyles.Selectable, False)
+        TabStop = False
     End Sub
 
     Public Property ChannelColor As Color

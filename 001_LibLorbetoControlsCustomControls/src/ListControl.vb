@@ -763,6 +763,10 @@ Partial Public Class ListControl
         PaintGrid()
     End Sub
 
+    Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
+        Return keyData = Keys.Up Or keyData = Keys.Down Or MyBase.IsInputKey(keyData)
+    End Function
+
     Private Sub me_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Dim RedrawBody As Boolean
         If e.KeyCode = Keys.Down Then
@@ -821,7 +825,7 @@ Partial Public Class ListControl
         End If
     End Sub
 
-    Private Sub PicDisplay_MouseWheel(sender As Object, e As MouseEventArgs) Handles PicDisplay.MouseWheel
+    Private Sub PicDisplay_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
         ' A positive delta scrolls up, moving by LargeChange per wheel event.
         If e.Delta > 0 Then
             CustomScrollbar1.Value -= CustomScrollbar1.LargeChange
