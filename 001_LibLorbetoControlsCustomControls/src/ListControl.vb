@@ -649,9 +649,8 @@ Partial Public Class ListControl
         Dim ColIndex As Integer = ColIndexAt(MouseX)
         Dim Boundary As Integer = 0
         For a = 0 To ColIndex - 1
-            Boundary += Widths(a).Width
-            ' A splitter is within 1 pixel of a boundary. Boundaries are summed from Widths alone,
-            ' without WidthPadding.
+            Boundary += Widths(a).Width + WidthPadding
+            ' A splitter is within 1 pixel of a boundary, where the header draws its border.
             If MouseX >= Boundary - 1 And MouseX <= Boundary + 1 Then ReturnValue = a
         Next
         Return ReturnValue
@@ -688,10 +687,10 @@ Partial Public Class ListControl
         Dim Index As Integer = 0
         Dim ReturnValue As Integer = -1
         For Each Size As SizeF In Widths
-            NodePosition += CInt(Size.Width)
+            NodePosition += CInt(Size.Width) + WidthPadding
             Index += 1
-            ' Index is incremented before it is stored, so with widths 80 and 120, X 50 gives 1, X
-            ' 150 gives 2, and anything past 200 gives -1.
+            ' Index is incremented before it is stored, so with widths 80 and 120 and padding 12,
+            ' X 50 gives 1, X 150 gives 2, and anything past 224 gives -1.
             If MouseX <= NodePosition Then
                 ReturnValue = Index
                 Exit For
@@ -740,13 +739,8 @@ Partial Public Class ListControl
     End Sub
 
     Private Function RowIndexAt(Y As Integer) As Integer
-        ' VB "/" gives a Double, and assigning it to Integer rounds it. With a font height of 20,
-        ' a header of 22 and Y = 70, (70 - 22 - 10 - 2) / 20 = 1.8, which rounds to 2.
-        Dim InnerTotal As Integer = (Y - HeaderHeight() - MyFont.Height / 2 - 2) / MyFont.Height
-        ' This gives the number of rows scrolled off the top. At BitmapY 23 it is 0. At BitmapY
-        ' -100 it is -6, which adds 6 to the result.
-        Dim UpBy As Integer = (BitmapY - HeaderHeight()) / MyFont.Height
-        Return InnerTotal - UpBy
+        ' The body is drawn at BitmapY, one row every font height.
+        Return Math.Floor((Y - BitmapY) / MyFont.Height)
     End Function
 
     Private Sub PicDisplay_DoubleClick(sender As Object, e As EventArgs) Handles PicDisplay.DoubleClick
