@@ -590,10 +590,8 @@ Partial Public Class ListControl
     End Sub
 
     Private Sub SortRowsOnColumn(ColNum As Integer, Order As SortOrder)
-        ' Sorting moves rows, so a kept index would point at a different row and the focus is
-        ' cleared. Because Sort runs in every DrawBody, this happens on each redraw while
-        ' KeepSorted is on.
-        mvarFocusedRow = -1
+        ' Sorting moves rows, so the focus follows the focused row to its new place.
+        Dim Focused As clsRow = FocusedRow
         Dim ArrayOfRows(GridRows.Count - 1) As clsRow
         For a = 0 To GridRows.Count - 1
             ArrayOfRows(a) = GridRows(a)
@@ -603,7 +601,6 @@ Partial Public Class ListControl
         RowComparer.SortCol = ColNum
         Try
             Array.Sort(ArrayOfRows, RowComparer)
-            RenumberRows()
         Catch ex As Exception
 
         End Try
@@ -611,6 +608,8 @@ Partial Public Class ListControl
         For Each Row As clsRow In ArrayOfRows
             GridRows.Add(Row)
         Next
+        RenumberRows()
+        mvarFocusedRow = GridRows.IndexOf(Focused)
     End Sub
 
     Private Sub Sort()
@@ -637,9 +636,8 @@ Partial Public Class ListControl
                 Else
                     CurrentSort = SortOrder.Ascending
                 End If
-                ' This turns on KeepSorted but does not redraw. The new order shows at the next
-                ' DrawBody.
                 SetupSort(ColNum, CurrentSort)
+                DrawGrid()
             End If
         End If
     End Sub

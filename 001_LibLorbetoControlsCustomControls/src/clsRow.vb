@@ -32,7 +32,8 @@ End Class
 
 ''' <summary>
 ''' Orders rows by the text of cell SortCol (1-based): as numbers when both are numbers, otherwise
-''' as text ignoring case. A row without that cell sorts as empty text.
+''' as text ignoring case. A row without that cell sorts as empty text; equal texts keep their
+''' order by Index.
 ''' </summary>
 Public Class clsRowComparer
     Implements IComparer(Of clsRow)
@@ -49,6 +50,8 @@ Public Class clsRowComparer
             Result = String.Compare(First, Second, StringComparison.OrdinalIgnoreCase)
         End If
         If SortOrder = SortOrder.Descending Then Result = -Result
+        ' Equal texts keep their present order (Index), so sorting again moves nothing.
+        If Result = 0 Then Result = x.Index.CompareTo(y.Index)
         Return Result
     End Function
 
