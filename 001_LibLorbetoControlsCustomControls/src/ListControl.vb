@@ -590,10 +590,8 @@ Partial Public Class ListControl
     End Sub
 
     Private Sub SortRowsOnColumn(ColNum As Integer, Order As SortOrder)
-        ' Sorting moves rows, so a kept index would point at a different row and the focus is
-        ' cleared. Because Sort runs in every DrawBody, this happens on each redraw while
-        ' KeepSorted is on.
-        mvarFocusedRow = -1
+        ' Sorting moves rows, so the focus follows the focused row to its new place.
+        Dim Focused As clsRow = FocusedRow
         Dim ArrayOfRows(GridRows.Count - 1) As clsRow
         For a = 0 To GridRows.Count - 1
             ArrayOfRows(a) = GridRows(a)
@@ -603,7 +601,6 @@ Partial Public Class ListControl
         RowComparer.SortCol = ColNum
         Try
             Array.Sort(ArrayOfRows, RowComparer)
-            RenumberRows()
         Catch ex As Exception
 
         End Try
@@ -611,6 +608,8 @@ Partial Public Class ListControl
         For Each Row As clsRow In ArrayOfRows
             GridRows.Add(Row)
         Next
+        RenumberRows()
+        mvarFocusedRow = GridRows.IndexOf(Focused)
     End Sub
 
     Private Sub Sort()
@@ -637,9 +636,8 @@ Partial Public Class ListControl
                 Else
                     CurrentSort = SortOrder.Ascending
                 End If
-                ' This turns on KeepSorted but does not redraw. The new order shows at the next
-                ' DrawBody.
                 SetupSort(ColNum, CurrentSort)
+                DrawGrid()
             End If
         End If
     End Sub
@@ -649,9 +647,8 @@ Partial Public Class ListControl
         Dim ColIndex As Integer = ColIndexAt(MouseX)
         Dim Boundary As Integer = 0
         For a = 0 To ColIndex - 1
-            Boundary += Widths(a).Width
-            ' A splitter is within 1 pixel of a boundary. Boundaries are summed from Widths alone,
-            ' without WidthPadding.
+            Boundary += Widths(a).Width + WidthPadding
+            ' A splitter is within 1 pixel of a boundary, where the header draws its border.
             If MouseX >= Boundary - 1 And MouseX <= Boundary + 1 Then ReturnValue = a
         Next
         Return ReturnValue
@@ -688,10 +685,10 @@ Partial Public Class ListControl
         Dim Index As Integer = 0
         Dim ReturnValue As Integer = -1
         For Each Size As SizeF In Widths
-            NodePosition += CInt(Size.Width)
+            NodePosition += CInt(Size.Width) + WidthPadding
             Index += 1
-            ' Index is incremented before it is stored, so with widths 80 and 120, X 50 gives 1, X
-            ' 150 gives 2, and anything past 200 gives -1.
+            ' Index is incremented before it is stored, so with widths 80 and 120 and padding 12,
+            ' X 50 gives 1, X 150 gives 2, and anything past 224 gives -1.
             If MouseX <= NodePosition Then
                 ReturnValue = Index
                 Exit For
@@ -740,13 +737,8 @@ Partial Public Class ListControl
     End Sub
 
     Private Function RowIndexAt(Y As Integer) As Integer
-        ' VB "/" gives a Double, and assigning it to Integer rounds it. With a font height of 20,
-        ' a header of 22 and Y = 70, (70 - 22 - 10 - 2) / 20 = 1.8, which rounds to 2.
-        Dim InnerTotal As Integer = (Y - HeaderHeight() - MyFont.Height / 2 - 2) / MyFont.Height
-        ' This gives the number of rows scrolled off the top. At BitmapY 23 it is 0. At BitmapY
-        ' -100 it is -6, which adds 6 to the result.
-        Dim UpBy As Integer = (BitmapY - HeaderHeight()) / MyFont.Height
-        Return InnerTotal - UpBy
+        ' The body is drawn at BitmapY, one row every font height.
+        Return Math.Floor((Y - BitmapY) / MyFont.Height)
     End Function
 
     Private Sub PicDisplay_DoubleClick(sender As Object, e As EventArgs) Handles PicDisplay.DoubleClick
@@ -762,6 +754,10 @@ Partial Public Class ListControl
         CreateBackground()
         PaintGrid()
     End Sub
+
+    Protected Overrides Function IsInputKey(keyData As Keys) As Boolean
+        Return keyData = Keys.Up Or keyData = Keys.Down Or MyBase.IsInputKey(keyData)
+    End Function
 
     Private Sub me_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Dim RedrawBody As Boolean
@@ -821,7 +817,7 @@ Partial Public Class ListControl
         End If
     End Sub
 
-    Private Sub PicDisplay_MouseWheel(sender As Object, e As MouseEventArgs) Handles PicDisplay.MouseWheel
+    Private Sub PicDisplay_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
         ' A positive delta scrolls up, moving by LargeChange per wheel event.
         If e.Delta > 0 Then
             CustomScrollbar1.Value -= CustomScrollbar1.LargeChange
