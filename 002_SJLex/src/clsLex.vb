@@ -207,6 +207,7 @@ Partial Public Class clsLex
             ' Text after the last separator becomes the final word, with the carried style and its
             ' own markers read. Empty input yields one empty word.
             strTemp = strText.Substring(intPos)
+            If blnFirstWord And strTemp <> "" Then strTemp = "  " & strTemp
             cWord = New clsWord
             cWord.Style = cf
             cWord.Centered = blnCentered

@@ -61,7 +61,7 @@ Public Class clsSentence
                 cWord = Me.colWords.Item(Me.colWords.Count)
 
                 If cWord.Word.EndsWith(" ") Then
-                    cWord.Word = cWord.Word.Trim
+                    cWord.Word = cWord.Word.Substring(0, cWord.Word.Length - 1)
 
                     cWord.Width -= SpaceWidth
                     Me.Width -= SpaceWidth
