@@ -260,8 +260,9 @@ Errsub:
         Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
 
         ' A user close only hides the form so the caller can still read SelectedFile. Other close
-        ' reasons, such as shutdown, let it close.
-        If UnloadMode = CloseReason.UserClosing Then
+        ' reasons, such as shutdown, let it close. A form already hidden (by Read or Exit; Mono
+        ' reports that end of the dialog as a user close too) keeps its SelectedFile.
+        If UnloadMode = CloseReason.UserClosing And Me.Visible Then
             Cancel = True
             Me.SelectedFile = ""
             Me.SaveLocalSettings()

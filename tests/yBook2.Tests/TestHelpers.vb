@@ -39,12 +39,15 @@ Friend Class DialogWatcher
     End Sub
 
     Private Sub Tick_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Tick.Tick
-        For Each Dialog As Form In Application.OpenForms.Cast(Of Form).ToList
+        ' The newest dialog first: one opened over another has to close before the one below
+        ' takes clicks.
+        For Each Dialog As Form In Application.OpenForms.Cast(Of Form).Reverse.ToList
             If Dialog.Modal AndAlso Dialog.Visible AndAlso Not Dialog.Tag Is Me Then
                 Dialog.Tag = Me
                 Dim Message As FieldInfo = Dialog.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Seen.Add(Dialog.Text & ": " & If(Message Is Nothing, "", CStr(Message.GetValue(Dialog))))
                 If Answer Is Nothing OrElse Not Answer(Dialog) Then Dialog.Close()
+                Exit For
             End If
         Next
     End Sub
