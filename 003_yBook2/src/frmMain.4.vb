@@ -418,7 +418,7 @@ ErrHandler:
         If Working Then Return
         Working = True
         RedShape()
-        r = New Random(CInt(Now.Ticks))
+        r = New Random(CInt(Now.Ticks And Integer.MaxValue))
         SaveBookMark()
         Do
             ' Random names from temp_0 to temp_99999 in DATAPATH; retry until one is free so no

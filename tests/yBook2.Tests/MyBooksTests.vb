@@ -55,4 +55,43 @@ Public Class MyBooksTests
             Assert.StartsWith("Jane Austen - Emma.txt (", Reader.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ExportsWriteTheTextAndImagesAndDeleteErasesTheBook()
+        Dim Book As String = MakeBook("pictured.html", "<p>A <b>pictured</b> book.</p><img src=""PIC.JPG"">")
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "newtile1.jpg"), Path.Combine(Path.GetDirectoryName(Book), "PIC.JPG"))
+        Dim Saved As String = NewFolder()
+        Using Watcher As New DialogWatcher(Function(Dialog)
+                                               If TypeOf Dialog Is Global.yBook2.frmExportImages Then
+                                                   DirectCast(Dialog, Global.yBook2.frmExportImages).txtFolder.Text = Saved
+                                                   DialogWatcher.Click(Dialog, "Export")
+                                                   Return False
+                                               End If
+                                               Return DialogWatcher.Click(Dialog, "Yes")
+                                           End Function), Reader As TestReader = StartReader(Book)
+            Reader.tsmExportText.PerformClick()
+            Assert.Contains("<B>pictured</B> book.", File.ReadAllText(Book & ".ybtxt"))
+            Reader.tsmExportImages.PerformClick()
+            Assert.True(File.Exists(Path.Combine(Saved, "image1.png")))
+            Reader.tsmDelete.PerformClick()
+            Assert.False(File.Exists(Book))
+            Assert.Equal("yBook2 (Unregistered Version)", Reader.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FileActionsOpenWhatTheySayAndTheLogShowsIt()
+        Dim Book As String = MakeBook("opened.txt", "One line. Two lines.")
+        Using Reader As TestReader = StartReader(Book)
+            Reader.tsmOpenFolder.PerformClick()
+            Reader.ViewFileAsHTMLToolStripMenuItem.PerformClick()
+            Reader.ViewLogFileToolStripMenuItem.PerformClick()
+            Reader.ViewLogFileToolStripMenuItem.PerformClick()
+            Dim Log As String = File.ReadAllText(Path.Combine(SettingsFolder, "log.txt"))
+            Assert.Contains("Opening " & Path.GetDirectoryName(Book) & "/", Log)
+            Assert.Contains("Opening " & Path.Combine(SettingsFolder, "log.txt"), Log)
+            Dim Html As String = Text.RegularExpressions.Regex.Match(Log, "Opening (\S+\.txt)" & vbLf).Groups(1).Value
+            Assert.Contains("One line. Two lines.", File.ReadAllText(Html))
+        End Using
+    End Sub
 End Class

@@ -174,4 +174,23 @@ Public Class ReaderTests
             Assert.Equal("[Settings]", File.ReadAllText(Path.Combine(SettingsFolder, "BookMarks.ini")).Trim)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub BooksOpenFromTheLoadDialogAReloadAndTheClipboard()
+        Dim Book As String = MakeBook("picked.txt", "A picked book.")
+        Using Watcher As New DialogWatcher(Function(Dialog)
+                                               DirectCast(Dialog, Global.yBook2.frmPickFile).Filename = Book
+                                               Return DialogWatcher.Click(Dialog, "OK")
+                                           End Function), Reader As TestReader = StartReader(New String() {})
+            Reader.Press(Keys.L)
+            Assert.StartsWith("picked.txt (", Reader.Text)
+            File.WriteAllText(Book, "The same book, changed.")
+            Reader.Press(Keys.L Or Keys.Control)
+            Assert.Contains("changed", PagesText())
+            Clipboard.SetText("Words <b>from</b> the clipboard.")
+            Reader.tsmReadFromClipboard.PerformClick()
+            Assert.Contains("from the clipboard.", PagesText())
+            Assert.Equal(FontStyle.Bold, Words().First(Function(w) w.Word.StartsWith("from")).Style)
+        End Using
+    End Sub
 End Class

@@ -46,7 +46,9 @@ Friend Class DialogWatcher
                 Dialog.Tag = Me
                 Dim Message As FieldInfo = Dialog.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Seen.Add(Dialog.Text & ": " & If(Message Is Nothing, "", CStr(Message.GetValue(Dialog))))
-                If Answer Is Nothing OrElse Not Answer(Dialog) Then Dialog.Close()
+                ' Answered from the dialog's own message loop, not from this tick, so that a
+                ' dialog the answer opens is answered in turn.
+                Dialog.BeginInvoke(New MethodInvoker(Sub() If Answer Is Nothing OrElse Not Answer(Dialog) Then Dialog.Close()))
                 Exit For
             End If
         Next
