@@ -59,6 +59,34 @@ Namespace LibLorbetoWin
             Return UpdateBase() & ProgName & If(Beta, "Beta", "") & ".html"
         End Function
 
+        ''' <summary>
+        ''' Fetches an address in the background: into the file Target when one is given, else as
+        ''' text. Completed is then called on Owner's thread with the text (or Nothing) and the
+        ''' error (or Nothing).
+        ''' </summary>
+        Public Sub Fetch(ByVal Owner As Control, ByVal Address As String, ByVal Target As String, ByVal Completed As Action(Of String, Exception))
+            cLog.AddAction("Fetching " & Address)
+            ' The handle is made here, on Owner's thread, so that a form not yet shown can be called back.
+            If Not Owner.IsHandleCreated Then Owner.Handle.ToString()
+            Threading.Tasks.Task.Run(Sub()
+                                         Dim Text As String = Nothing
+                                         Dim Failure As Exception = Nothing
+                                         Try
+                                             Using Client As New Net.WebClient
+                                                 If Target Is Nothing Then
+                                                     Client.Encoding = Encoding.UTF8
+                                                     Text = Client.DownloadString(Address)
+                                                 Else
+                                                     Client.DownloadFile(Address, Target)
+                                                 End If
+                                             End Using
+                                         Catch ex As Exception
+                                             Failure = ex
+                                         End Try
+                                         Owner.BeginInvoke(Completed, Text, Failure)
+                                     End Sub)
+        End Sub
+
         Private Function UpdateBase() As String
             Dim Base As String = cSettings.sGet("UpdateServer", "https://update.invalid/")
             If Not Base.EndsWith("/") Then Base &= "/"
