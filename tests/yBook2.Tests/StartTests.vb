@@ -13,8 +13,8 @@ Public Class StartTests
     End Function
 
     ''' <summary>
-    ''' Starts yBook2.exe with HOME set, waits for its window with the title, presses the keys on
-    ''' it and waits for the program to end.
+    ''' Starts yBook2.exe with HOME set, waits for its window with the title, gives it the keys
+    ''' (xdotool key commands) and waits for the program to end.
     ''' </summary>
     Private Shared Sub RunReader(ByVal Home As String, ByVal Arguments As String, ByVal Title As String, ByVal Keys As String)
         Dim Reader As Process = Run("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "yBook2.exe") & """ " & Arguments, Home)
@@ -27,7 +27,7 @@ Public Class StartTests
                                     Return Window <> ""
                                 End Function, 60), "no window titled " & Title)
             Threading.Thread.Sleep(2000)
-            Run("xdotool", "windowfocus " & Window.Split()(0) & " sleep 0.5 key --delay 500 " & Keys).WaitForExit()
+            Run("xdotool", "windowfocus " & Window.Split()(0) & " sleep 0.5 " & Keys).WaitForExit()
             Assert.True(Reader.WaitForExit(30000), "the keys " & Keys & " did not end the program")
         Finally
             If Not Reader.HasExited Then Reader.Kill()
@@ -38,7 +38,7 @@ Public Class StartTests
     Public Sub ProgramStartsOnTheTitlePageAndQuitsOnQ()
         Dim Home As String = NewFolder()
         Dim Settings As String = Path.Combine(Home, ".config", "yBook2")
-        RunReader(Home, "", "^yBook2 \(Unregistered Version\)$", "q")
+        RunReader(Home, "", "^yBook2 \(Unregistered Version\)$", "key q")
         For Each Name As String In {"yBook2.ini", "log.txt", "BookMarks.ini"}
             Assert.True(File.Exists(Path.Combine(Settings, Name)), Name)
         Next
@@ -50,11 +50,11 @@ Public Class StartTests
         Dim Home As String = NewFolder()
         Dim Settings As String = Path.Combine(Home, ".config", "yBook2", "yBook2.ini")
         Dim Book As String = MakeBook("kept.txt", Paragraphs(30))
-        RunReader(Home, """" & Book & """", "^kept.txt \(", "Right b q")
+        RunReader(Home, """" & Book & """", "^kept.txt \(", "keydown ctrl key l keyup ctrl sleep 2 key --delay 500 Right b q")
         Assert.Contains("BarHidden=True", File.ReadAllText(Settings))
         Assert.Matches("kept.txt=[1-9]", File.ReadAllText(Path.Combine(Home, ".config", "yBook2", "BookMarks.ini")))
         Assert.Contains(Book, File.ReadAllText(Path.Combine(Home, ".config", "yBook2", "recent.txt")))
-        RunReader(Home, "", "^kept.txt \(", "q")
+        RunReader(Home, "", "^kept.txt \(", "key q")
         Assert.Contains("BarHidden=True", File.ReadAllText(Settings))
         Assert.Contains("MainWidth=", File.ReadAllText(Settings))
     End Sub
