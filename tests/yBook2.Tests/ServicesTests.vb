@@ -120,9 +120,7 @@ Public Class ServicesTests
                                                If Not TypeOf Dialog Is frmReg Then Return False
                                                Dialog.Controls("txtName").Text = "Ann Reader"
                                                Dialog.Controls("txtSerial").Text = "1234-5678"
-                                               ' Clicked after the watcher's tick, so that the same watcher answers the refusal.
-                                               Dialog.BeginInvoke(New MethodInvoker(Sub() DialogWatcher.Click(Dialog, "OK")))
-                                               Return True
+                                               Return DialogWatcher.Click(Dialog, "OK")
                                            End Function)
             Reader.RegisterToolStripMenuItem.PerformClick()
             Assert.Contains(Watcher.Seen, Function(Seen) Seen.Contains("not accepted"))
