@@ -198,6 +198,31 @@ Public Class ListControlTests
     End Sub
 
     <Fact>
+    Public Sub DeletingRenumbersRowsClearingDropsTheFocusAndTheBarFollowsTheCount()
+        Using List As New ListUnderTest(15, "No", "Name")
+            Assert.Equal(15, List.Bar.Maximum)
+            List.DeleteRow(0)
+            List.DeleteRow(-1)
+            List.DeleteRow(14)
+            Assert.Equal(Enumerable.Range(1, 14), List.Select(Function(r) r.Index))
+            Assert.Equal("2", List(0).Cells(1).Text)
+            Assert.Equal(14, List.Bar.Maximum)
+            For a = 1 To 6
+                List.DeleteRow(0)
+            Next
+            Assert.Equal(10, List.Bar.Maximum)
+            List.FocusRow(8)
+            Assert.Null(List.FocusedRow)
+            List.FocusRow(7)
+            Assert.Same(List(7), List.FocusedRow)
+            List.ClearRows()
+            List.AddRow(ListUnderTest.MakeRow("1"))
+            Assert.Null(List.FocusedRow)
+            Assert.Equal(1, List(0).Index)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub BorderlessListReportsItsWholeSizeByFrameFit()
         Using List As New ListUnderTest(3, "No"), Framed As New ListUnderTest(3, "No")
             Dim Heights As New List(Of Integer)
