@@ -191,6 +191,8 @@ Partial Friend Class frmMain
         Try
             cLog.AddAction("Setting up book display")
             SetupBook()
+            ' The page-edge strips take the widths they are drawn with before the page is measured.
+            DisplayPageLocation()
             cLog.AddAction("Reflowing text")
             Reflow(False)
             Me.BringToFront()

@@ -83,9 +83,9 @@ Public Class ReaderTests
             Reader.Press(Keys.Right)
             Reader.Press(Keys.Right)
             Dim Place As Integer = Lex.cLex.Page(Reader.CurrentPage).CharLast
-            Dim Pages As Integer = Lex.cLex.PageCount
+            Dim FirstPageEnd As Integer = Lex.cLex.Page(1).CharLast
             Reader.cmdBiggerFont.PerformClick()
-            Assert.True(Lex.cLex.PageCount > Pages)
+            Assert.True(Lex.cLex.Page(1).CharLast < FirstPageEnd)
             Assert.InRange(Lex.cLex.PageIndex(Place) - Reader.CurrentPage, 0, 1)
             Reader.lblFontsize.PerformClick()
             Assert.Equal(16, Lex.cLex.PageFont.SizeInPoints)
