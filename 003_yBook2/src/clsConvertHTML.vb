@@ -35,14 +35,17 @@ Class clsConvertHTML
     ''' <summary>
     ''' HTML bold (b, strong), italic (i, em), underline (u) and centre tags and their closers
     ''' become the reader's markers, written escaped (&amp;lt;B&amp;gt;) so that StripHTMLF
-    ''' leaves them and HTMLToCharF brings them back. Line ends in the source are spaces, as in
-    ''' HTML; centre, paragraph, heading, list, row and line-break ends become a blank line,
-    ''' which clsConvertPara.Reformat turns into a paragraph end.
+    ''' leaves them and HTMLToCharF brings them back. Where the text has paragraph markup, line
+    ''' ends in the source are spaces, as in HTML, and centre, paragraph, heading, list, row and
+    ''' line-break ends become a blank line, which clsConvertPara.Reformat turns into a paragraph
+    ''' end; text without it (PalmDOC, the clipboard) keeps its line ends as paragraph ends.
     ''' </summary>
     Private Sub ConvertToyBook2Formatting(ByRef Html As String)
         Dim Markers(,) As String = {{"b|strong", "B"}, {"i|em", "I"}, {"u", "U"}, {"center", "center"}}
 
-        Html = Text.RegularExpressions.Regex.Replace(Html, "\s*[\r\n]+\s*", " ")
+        If Text.RegularExpressions.Regex.IsMatch(Html, "<(/?p|br|/?div|/?h[1-6]|/?li|/?tr|/?center)[\s/>]", Text.RegularExpressions.RegexOptions.IgnoreCase) Then
+            Html = Text.RegularExpressions.Regex.Replace(Html, "\s*[\r\n]+\s*", " ")
+        End If
         Html = Text.RegularExpressions.Regex.Replace(Html, "</center>", "$0" & vbCrLf & vbCrLf, Text.RegularExpressions.RegexOptions.IgnoreCase)
 
         For i As Integer = 0 To Markers.GetUpperBound(0)

@@ -544,7 +544,7 @@ ExitSub:
                         End If
                         LoopC = LoopC + 1
 
-                        If LoopC >= DataSize Then
+                        If LoopC > DataSize Then
                             Throw New Exception(cLang.GetTranslation("Next char missing in DecompressAndSave") & "Expected another byte but there wasn't one.")
                         End If
 

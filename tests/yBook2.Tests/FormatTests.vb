@@ -33,7 +33,7 @@ Public Class FormatTests
     ''' bytes, record 0 (compression 1 or 2, text length, record count) and one record per text.
     ''' Compression writes " x" as the single byte x + 128.
     ''' </summary>
-    Private Shared Function PalmDoc(ByVal Records() As String, ByVal Compressed As Boolean, Optional ByVal Type As String = "TEXtREAd") As String
+    Private Shared Function PalmDoc(ByVal Records() As String, ByVal Compressed As Boolean, Optional ByVal Type As String = "TEXtREAd", Optional ByVal Name As String = "palm.pdb") As String
         Dim Latin1 As Text.Encoding = Text.Encoding.GetEncoding(28591)
         Dim Bodies As List(Of Byte()) = Records.Select(Function(r) Latin1.GetBytes(If(Compressed, Text.RegularExpressions.Regex.Replace(r, " ([@-~])", Function(m) ChrW(AscW(m.Groups(1).Value) + 128)), r))).ToList
         Bodies.Insert(0, Numbers({If(Compressed, 2, 1) << 16, Records.Sum(Function(r) r.Length), (Records.Length << 16) Or 4096, 0}))
@@ -46,7 +46,7 @@ Public Class FormatTests
         Next
         Book.AddRange({CByte(0), CByte(0)})
         Bodies.ForEach(Sub(b) Book.AddRange(b))
-        Dim BookPath As String = Path.Combine(NewFolder(), "palm.pdb")
+        Dim BookPath As String = Path.Combine(NewFolder(), Name)
         File.WriteAllBytes(BookPath, Book.ToArray)
         Return BookPath
     End Function
@@ -62,8 +62,7 @@ Public Class FormatTests
     Public Sub TextBookRebuildsParagraphsAndTitleCountsWords()
         Dim Book As String = MakeBook("story.txt", "The first line of a paragraph" & vbCrLf & "wraps onto this one." & vbCrLf & vbCrLf & "Chapter Two" & vbCrLf & vbCrLf & "The end.")
         Using Reader As TestReader = StartReader(Book)
-            Dim Paragraphs As String = String.Concat(Global.yBook2.modGlobals.cLex.Cast(Of SJLex.clsPage).SelectMany(Function(p) p.Cast(Of SJLex.clsSentence)).Select(Function(l) l.Sentence.Trim & If(l.EOP, "|", " ")))
-            Assert.Equal("The first line of a paragraph wraps onto this one.||Chapter Two||The end.|", Paragraphs)
+            Assert.Equal("The first line of a paragraph wraps onto this one.||Chapter Two||The end.|", ParagraphText())
             Assert.Equal("story.txt (" & Global.yBook2.modGlobals.cLex.WordCount & " words) (Unregistered Version)", Reader.Text)
         End Using
     End Sub
@@ -106,6 +105,15 @@ Public Class FormatTests
                 Assert.Equal(String.Concat(Records).Trim, Flat())
             End Using
         Next
+    End Sub
+
+    <Fact>
+    Public Sub PalmDocKeepsItsParagraphsAndABackReferenceThatEndsTheBook()
+        ' The book ends with "end" copied from 9 bytes back: &H80 Or (9 >> 5), then (9 << 3) Or (3 - 3).
+        Dim Records() As String = {"The first paragraph." & vbCrLf, "The second one: the end, the " & ChrW(&H80) & ChrW(9 << 3)}
+        Using Reader As TestReader = StartReader(PalmDoc(Records, True, Name:="plain.prc"))
+            Assert.Equal("The first paragraph.|The second one: the end, the end|", ParagraphText())
+        End Using
     End Sub
 
     <Fact>

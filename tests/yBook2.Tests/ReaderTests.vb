@@ -187,9 +187,9 @@ Public Class ReaderTests
             File.WriteAllText(Book, "The same book, changed.")
             Reader.Press(Keys.L Or Keys.Control)
             Assert.Contains("changed", PagesText())
-            Clipboard.SetText("Words <b>from</b> the clipboard.")
+            Clipboard.SetText("Words <b>from</b> the clipboard." & vbCrLf & "A second paragraph.")
             Reader.tsmReadFromClipboard.PerformClick()
-            Assert.Contains("from the clipboard.", PagesText())
+            Assert.Equal("Words from the clipboard.|A second paragraph.|", ParagraphText())
             Assert.Equal(FontStyle.Bold, Words().First(Function(w) w.Word.StartsWith("from")).Style)
         End Using
     End Sub

@@ -136,6 +136,13 @@ Friend Module Helpers
         Return String.Concat(Enumerable.Range(First, Math.Min(Last, Lex.PageCount) - First + 1).Select(Function(i) Lex.Page(i).Text()))
     End Function
 
+    ''' <summary>
+    ''' The laid-out lines, trimmed, each followed by "|" at a paragraph end and by a space elsewhere.
+    ''' </summary>
+    Public Function ParagraphText() As String
+        Return String.Concat(Global.yBook2.modGlobals.cLex.Cast(Of SJLex.clsPage).SelectMany(Function(p) p.Cast(Of SJLex.clsSentence)).Select(Function(l) l.Sentence.Trim & If(l.EOP, "|", " ")))
+    End Function
+
     Public Function Words() As IEnumerable(Of SJLex.clsWord)
         Return Global.yBook2.modGlobals.cLex.Cast(Of SJLex.clsPage).SelectMany(Function(p) p.Cast(Of SJLex.clsSentence)).SelectMany(Function(s) s.Cast(Of SJLex.clsWord))
     End Function
