@@ -16,9 +16,9 @@ Friend Class frmFontSel
 #End Region
 
 	Private Sub cmdCancel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdCancel.Click
-		' Cancel hides rather than closes, so the form and its filled list survive for the next
-		' call, and PickFont returns the font name it was given.
-		Me.Hide()
+		' A dialog shown with ShowDialog is only hidden when it closes, so the form and its filled
+		' list survive for the next call, and PickFont returns the font name it was given.
+		Me.Close()
 		cDelay.DoEvents()
 	End Sub
 	
@@ -26,7 +26,7 @@ Friend Class frmFontSel
 		SelectedFont = lstFonts.Text
 		' The list choice is saved only on OK.
 		cSettings.sSet("ShowAllFonts", ShowAllFonts)
-		Me.Hide()
+		Me.Close()
 		cDelay.DoEvents()
 	End Sub
 	

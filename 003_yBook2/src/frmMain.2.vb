@@ -98,7 +98,8 @@ Partial Friend Class frmMain
             MyBooks = New frmMyBooks
         End If
 
-
+        ' Mono keeps the last dialog result across ShowDialog calls; the form reads it on closing.
+        MyBooks.DialogResult = Windows.Forms.DialogResult.None
         MyBooks.ShowDialog()
 
         Dim s As String = MyBooks.SelectedFile

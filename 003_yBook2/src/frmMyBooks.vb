@@ -35,11 +35,11 @@ Friend Class frmMyBooks
 	End Sub
 	
 	Private Sub cmdExit_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdExit.Click
-        ' An empty SelectedFile tells the caller that no book was chosen. The form is hidden
-        ' rather than closed so it can be shown again.
+        ' An empty SelectedFile tells the caller that no book was chosen. Closed after ShowDialog,
+        ' the form is only hidden, so it can be shown again.
         SelectedFile = ""
         SaveLocalSettings()
-		Me.Hide()
+		Me.Close()
 		cDelay.DoEvents()
 	End Sub
 	
@@ -71,7 +71,7 @@ Friend Class frmMyBooks
 	Private Sub cmdRead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRead.Click
 		' The caller opens the full path held in the focused item's tag.
 		SelectedFile = ListFiles.FocusedItem.Tag
-		Me.Hide()
+		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 		cDelay.DoEvents()
 	End Sub
 	
@@ -259,18 +259,14 @@ Errsub:
         Dim Cancel As Boolean = eventArgs.Cancel
         Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
 
-        ' A user close only hides the form so the caller can still read SelectedFile. Other close
-        ' reasons, such as shutdown, let it close. A form already hidden (by Read or Exit; Mono
-        ' reports that end of the dialog as a user close too) keeps its SelectedFile.
-        If UnloadMode = CloseReason.UserClosing And Me.Visible Then
-            Cancel = True
+        ' A user close chooses no book; the dialog is only hidden, so the caller can still read
+        ' SelectedFile. Read's close (Mono reports it as a user close too) keeps its SelectedFile.
+        If UnloadMode = CloseReason.UserClosing And Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
             Me.SelectedFile = ""
             Me.SaveLocalSettings()
-            Me.Hide()
-            cDelay.DoEvents()
         End If
 
-        ' Cancel is a local copy, so it has to be written back for the hide to take effect.
+        ' Cancel is a local copy, so it has to be written back.
         eventArgs.Cancel = Cancel
     End Sub
 
@@ -347,6 +343,8 @@ Errsub:
     Private Sub TreeView1_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick
         Dim Node As System.Windows.Forms.TreeNode = eventArgs.Node
 
+        ' Under Mono the clicked node is not yet the selected one when this event comes.
+        TreeView1.SelectedNode = Node
         ' With Sticky checked, the author stays the same across folder clicks.
         If Node.Tag = "" And chkStick.CheckState <> System.Windows.Forms.CheckState.Checked Then
             txtAuthor.Text = Node.Text
@@ -512,7 +510,7 @@ Errsub:
             Me.txtPreview.Font = New System.Drawing.Font("Ms Sans Serif", 10, FontStyle.Regular)
             cFile.ReadTextFile(ListFiles.FocusedItem.Tag, mText)
             If cFile.ExtOnly(LCase(Filename)) = "rtf" Or cFile.ExtOnly(LCase(Filename)) = "ybrtf" Then
-                txtPreview.Text = mText
+                txtPreview.Rtf = mText
                 mText = txtPreview.Text
             Else
                 mText = cHtml.HTMLToPlainTextF(mText)
@@ -564,6 +562,7 @@ Errsub:
         Next
         If mFiles.Count > 0 Then
             ListFiles.Items(0).Selected = True
+            ListFiles.Items(0).Focused = True
             ' The first file is previewed 100 ms after the list is rebuilt, through the same timer
             ' path as a click.
             TimerDisplayClicked.Enabled = True

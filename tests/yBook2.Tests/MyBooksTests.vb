@@ -7,38 +7,42 @@ Imports System.Reflection
 Public Class MyBooksTests
     Private Shared Sub ClickNode(ByVal Books As Global.yBook2.frmMyBooks, ByVal Name As String)
         Dim Node As TreeNode = Books.TreeView1.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = Name)
-        Books.TreeView1.SelectedNode = Node
         GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Books.TreeView1, {New TreeNodeMouseClickEventArgs(Node, MouseButtons.Left, 1, 0, 0)})
-    End Sub
-
-    Private Shared Sub ClickFile(ByVal Books As Global.yBook2.frmMyBooks, ByVal Name As String)
-        Dim Item As ListViewItem = Books.ListFiles.Items.Cast(Of ListViewItem).First(Function(i) i.Text = Name)
-        Item.Focused = True
-        Item.Selected = True
         WaitFor(Function() Not Books.TimerDisplayClicked.Enabled, 5)
     End Sub
 
+    ''' <summary>
+    ''' Opened three times: scan, previews, rename and Read; Scan then Read at once, which reads the
+    ''' first file listed; closed with no choice. The reader takes mouse clicks after each close.
+    ''' </summary>
     <Fact>
     Public Sub MyBooksScansPreviewsRenamesAndReads()
         Dim Root As String = NewFolder()
         Directory.CreateDirectory(Path.Combine(Root, "Austen", "Novels"))
-        File.WriteAllText(Path.Combine(Root, "Austen", "emma.txt"), "Emma Woodhouse, handsome, clever, and rich.")
+        File.WriteAllText(Path.Combine(Root, "Austen", "emma.txt"), "Emma Woodhouse, handsome, clever, and rich." & vbCrLf & vbCrLf & Paragraphs(30))
+        File.WriteAllText(Path.Combine(Root, "Austen", "Novels", "persuasion.rtf"), "{\rtf1\ansi Anne Elliot of Kellynch Hall.\par " & Paragraphs(30).Replace(vbCrLf, "\par ") & "}")
         File.WriteAllText(Path.Combine(Root, "Austen", "notes.doc"), "not a book")
         Using Archive As ZipArchive = ZipFile.Open(Path.Combine(Root, "stories.zip"), ZipArchiveMode.Create)
             Archive.CreateEntry("first.txt")
             Archive.CreateEntry("second.txt")
         End Using
-        Dim Nodes As String = "", Files As String = "", Entries As String = "", Preview As String = ""
+        Dim Nodes As String = "", Files As String = "", Entries As String = "", Preview As String = "", RtfPreview As String = "", Opened As Integer = 0
         Using Watcher As New DialogWatcher(Function(Dialog)
                                                If Not TypeOf Dialog Is Global.yBook2.frmMyBooks Then Return False
                                                Dim Books As Global.yBook2.frmMyBooks = Dialog
+                                               Opened += 1
+                                               If Opened = 2 Then
+                                                   Books.cmdScan.PerformClick()
+                                                   Return DialogWatcher.Click(Dialog, "Read")
+                                               End If
+                                               If Opened = 3 Then Return False
+                                               WaitFor(Function() Not Books.TimerDisplayClicked.Enabled, 5)
+                                               RtfPreview = Books.txtPreview.Text
                                                Nodes = String.Join(",", Books.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
                                                ClickNode(Books, "Unsorted Books")
-                                               ClickFile(Books, "stories.zip")
                                                Entries = String.Join(",", Books.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                                                ClickNode(Books, "Austen")
                                                Files = String.Join(",", Books.ListFiles.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
-                                               ClickFile(Books, "emma.txt")
                                                Preview = Books.txtPreview.Text
                                                Books.txtAuthor.Text = "Jane Austen"
                                                Books.txtTitle.Text = "Emma"
@@ -50,9 +54,21 @@ Public Class MyBooksTests
             Assert.Equal("Austen,Novels,Unsorted Books", Nodes)
             Assert.Equal("first.txt,second.txt", Entries)
             Assert.Equal("emma.txt", Files)
-            Assert.Equal("Emma Woodhouse, handsome, clever, and rich.", Preview.Trim)
+            Assert.StartsWith("Emma Woodhouse, handsome, clever, and rich.", Preview)
+            Assert.StartsWith("Anne Elliot of Kellynch Hall.", RtfPreview)
+            Assert.DoesNotContain("{\rtf", RtfPreview)
             Assert.True(File.Exists(Path.Combine(Root, "Austen", "Jane Austen - Emma.txt")))
             Assert.StartsWith("Jane Austen - Emma.txt (", Reader.Text)
+            Dim Pages() As PictureBox = Reader.Field(Of PictureBox())("Page")
+            Assert.True(ClickTurnsThePage(Reader, Pages(1)))
+            ' The watcher marks a dialog it answered; the same form shown again is a new dialog.
+            Reader.Field(Of Form)("MyBooks").Tag = Nothing
+            Reader.ToolStripMenuItem33.PerformClick()
+            Assert.StartsWith("persuasion.rtf (", Reader.Text)
+            Reader.Field(Of Form)("MyBooks").Tag = Nothing
+            Reader.ToolStripMenuItem33.PerformClick()
+            Assert.StartsWith("persuasion.rtf (", Reader.Text)
+            Assert.True(ClickTurnsThePage(Reader, Pages(1)))
         End Using
     End Sub
 

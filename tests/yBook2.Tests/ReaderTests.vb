@@ -91,6 +91,7 @@ Public Class ReaderTests
             Assert.Equal(16, Lex.cLex.PageFont.SizeInPoints)
             Reader.tssFontName.PerformClick()
             Assert.Equal("DejaVu Sans", Lex.cLex.PageFont.Name)
+            Assert.True(ClickTurnsThePage(Reader, Reader.Field(Of PictureBox())("Page")(1)))
         End Using
     End Sub
 

@@ -47,8 +47,14 @@ Friend Class DialogWatcher
                 Dim Message As FieldInfo = Dialog.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Seen.Add(Dialog.Text & ": " & If(Message Is Nothing, "", CStr(Message.GetValue(Dialog))))
                 ' Answered from the dialog's own message loop, not from this tick, so that a
-                ' dialog the answer opens is answered in turn.
-                Dialog.BeginInvoke(New MethodInvoker(Sub() If Answer Is Nothing OrElse Not Answer(Dialog) Then Dialog.Close()))
+                ' dialog the answer opens is answered in turn. An answer that fails closes it.
+                Dialog.BeginInvoke(New MethodInvoker(Sub()
+                                                         Try
+                                                             If Answer Is Nothing OrElse Not Answer(Dialog) Then Dialog.Close()
+                                                         Catch
+                                                             Dialog.Close()
+                                                         End Try
+                                                     End Sub))
                 Exit For
             End If
         Next
@@ -145,6 +151,17 @@ Friend Module Helpers
 
     Public Function Words() As IEnumerable(Of SJLex.clsWord)
         Return Global.yBook2.modGlobals.cLex.Cast(Of SJLex.clsPage).SelectMany(Function(p) p.Cast(Of SJLex.clsSentence)).SelectMany(Function(s) s.Cast(Of SJLex.clsWord))
+    End Function
+
+    ''' <summary>
+    ''' Clicks the middle of the control with the real mouse (xdotool), as a user does, and says
+    ''' whether the reader's page changed within five seconds.
+    ''' </summary>
+    Public Function ClickTurnsThePage(ByVal Reader As TestReader, ByVal Target As Control) As Boolean
+        Dim Page As Integer = Reader.CurrentPage
+        Dim Middle As Point = Target.PointToScreen(New Point(Target.Width \ 2, Target.Height \ 2))
+        Process.Start("xdotool", "mousemove " & Middle.X & " " & Middle.Y & " click 1")
+        Return WaitFor(Function() Reader.CurrentPage <> Page, 5)
     End Function
 
     Public Function WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Seconds As Integer = 20) As Boolean
