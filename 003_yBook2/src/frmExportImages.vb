@@ -6,6 +6,8 @@ Imports LibLorbetoWin.Globals
 Friend Class frmExportImages
     Private Sub frmExportImages_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         lblCount.Text = "The open book holds " & Images.ImageCount & " images. Save them in:"
+        ' A start with a book does not read the default folder.
+        If TextDir = "" Then ReadDefaultPath()
         txtFolder.Text = TextDir
         cmdExport.Enabled = Images.ImageCount > 0
     End Sub

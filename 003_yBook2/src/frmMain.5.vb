@@ -199,12 +199,12 @@ Private Sub cLex_FinishedReflow(Count As Integer)
 End Sub
 
 Private Sub DrawPages()
-  ' In single-page mode the one visible page is Page(1), drawn as the right page.
+  ' In single-page mode the one visible page is Page(0), drawn as the left page.
   If SinglePageMode Then
-    With Page(1)
+    With Page(0)
       Dim FBitmap As Bitmap
       FBitmap = .Image
-      PlotOnPage(FBitmap, ePages.Right, CurrentPage)
+      PlotOnPage(FBitmap, ePages.Left, CurrentPage)
       .Image = FBitmap
     End With
   Else

@@ -559,12 +559,14 @@ Partial Class frmMain
         Me.cmdFindPrev.Name = "cmdFindPrev"
         Me.cmdFindPrev.Size = New System.Drawing.Size(25, 25)
         Me.cmdFindPrev.Text = "<"
+        Me.cmdFindPrev.Visible = False
         '
         'lblSearch
         '
         Me.lblSearch.Font = New System.Drawing.Font("Segoe UI", 11.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.lblSearch.Name = "lblSearch"
         Me.lblSearch.Size = New System.Drawing.Size(100, 28)
+        Me.lblSearch.Visible = False
         '
         'cmdFindNext
         '
@@ -575,11 +577,13 @@ Partial Class frmMain
         Me.cmdFindNext.Name = "cmdFindNext"
         Me.cmdFindNext.Size = New System.Drawing.Size(25, 25)
         Me.cmdFindNext.Text = ">"
+        Me.cmdFindNext.Visible = False
         '
         'ToolStripSeparator13
         '
         Me.ToolStripSeparator13.Name = "ToolStripSeparator13"
         Me.ToolStripSeparator13.Size = New System.Drawing.Size(6, 28)
+        Me.ToolStripSeparator13.Visible = False
         '
         'cmdSmallerFont
         '

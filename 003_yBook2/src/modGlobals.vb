@@ -39,9 +39,11 @@ Friend Module modGlobals
     Public RegSerial As String = ""
 
     ''' <summary>
-    ''' The folder books are looked for in: the one stored as "Path", else My Documents.
+    ''' The folder books are looked for in: the one stored as "Path" while it exists, else My
+    ''' Documents.
     ''' </summary>
     Public Sub ReadDefaultPath()
-        TextDir = cSettings.sGet("Path", cSpecialFolders.MyDocsFolder)
+        TextDir = cSettings.sGet("Path", "")
+        If Not IO.Directory.Exists(TextDir) Then TextDir = cSpecialFolders.MyDocsFolder
     End Sub
 End Module

@@ -79,12 +79,11 @@ Public Class MyBooksTests
         Dim Saved As String = NewFolder()
         Using Watcher As New DialogWatcher(Function(Dialog)
                                                If TypeOf Dialog Is Global.yBook2.frmExportImages Then
-                                                   DirectCast(Dialog, Global.yBook2.frmExportImages).txtFolder.Text = Saved
                                                    DialogWatcher.Click(Dialog, "Export")
                                                    Return False
                                                End If
                                                Return DialogWatcher.Click(Dialog, "Yes")
-                                           End Function), Reader As TestReader = StartReader(Book)
+                                           End Function), Reader As TestReader = StartReader(Book, "Path=" & Saved)
             Reader.tsmExportText.PerformClick()
             Assert.Contains("<B>pictured</B> book.", File.ReadAllText(Book & ".ybtxt"))
             Reader.tsmExportImages.PerformClick()

@@ -50,14 +50,33 @@ Public Class ReaderTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The picture on the one page of single-page mode, Page(0).
+    ''' </summary>
+    Private Shared Function SinglePagePicture(ByVal Reader As TestReader) As Byte()
+        Using Picture As New MemoryStream
+            Reader.Field(Of PictureBox())("Page")(0).Image.Save(Picture, Imaging.ImageFormat.Png)
+            Return Picture.ToArray
+        End Using
+    End Function
+
     <Fact>
-    Public Sub GoToPageShowsThePickedPageOnAnEvenLeftPage()
+    Public Sub GoToPageShowsThePickedPageOnAnEvenLeftPageOrAlone()
         Using Watcher As New DialogWatcher(Function(Dialog)
+                                               If Not TypeOf Dialog Is Global.yBook2.frmPageNav Then Return False
                                                DirectCast(Dialog, Global.yBook2.frmPageNav).nudPage.Value = 5
                                                Return DialogWatcher.Click(Dialog, "OK")
-                                           End Function), Reader As TestReader = StartReader(LongBook())
+                                           End Function), Reader As TestReader = StartReader(MakeBook("longer.txt", Paragraphs(80)))
             Reader.Press(Keys.G)
             Assert.Equal(4, Reader.CurrentPage)
+            Reader.Press(Keys.D1)
+            Reader.Press(Keys.G)
+            Dim Shown() As Byte = SinglePagePicture(Reader)
+            ' A turn away and back draws the page chosen on the one page shown.
+            Reader.Press(Keys.Right)
+            Reader.Press(Keys.Left)
+            Assert.Equal(4, Reader.CurrentPage)
+            Assert.Equal(Shown, SinglePagePicture(Reader))
         End Using
     End Sub
 

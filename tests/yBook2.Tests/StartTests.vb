@@ -29,6 +29,7 @@ Public Class StartTests
             Threading.Thread.Sleep(2000)
             Run("xdotool", "windowfocus " & Window.Split()(0) & " sleep 0.5 " & Keys).WaitForExit()
             Assert.True(Reader.WaitForExit(30000), "the keys " & Keys & " did not end the program")
+            Assert.Equal(0, Reader.ExitCode)
         Finally
             If Not Reader.HasExited Then Reader.Kill()
         End Try

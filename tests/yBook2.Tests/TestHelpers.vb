@@ -102,6 +102,8 @@ Friend Module Helpers
         Directory.CreateDirectory(SettingsFolder)
         File.WriteAllLines(Path.Combine(SettingsFolder, "yBook2.ini"), {"[Settings]", "InstantPageTurn=True"}.Concat(Settings))
         SetCommandLine(CommandLine)
+        ' As in a new process, no book folder has been read yet.
+        Global.yBook2.modGlobals.TextDir = Nothing
         Dim Reader As New TestReader
         Reader.Show()
         Application.DoEvents()
