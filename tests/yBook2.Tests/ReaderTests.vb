@@ -211,6 +211,9 @@ Public Class ReaderTests
             Reader.tsmReadFromClipboard.PerformClick()
             Assert.Equal("Words from the clipboard.|A second paragraph.|", ParagraphText())
             Assert.Equal(FontStyle.Bold, Words().First(Function(w) w.Word.StartsWith("from")).Style)
+            Clipboard.Clear()
+            Reader.tsmReadFromClipboard.PerformClick()
+            Assert.Equal("yBook2 (Unregistered Version)", Reader.Text)
         End Using
     End Sub
 End Class

@@ -74,7 +74,7 @@ Namespace LibLorbeto.SJFile
         Public Function IsUnicodeFile(ByVal Filename As String) As Boolean
             Dim Bytes() As Byte = File.ReadAllBytes(Filename)
             If Bytes.Length >= 2 AndAlso ((Bytes(0) = &HFF And Bytes(1) = &HFE) Or (Bytes(0) = &HFE And Bytes(1) = &HFF)) Then Return True
-            If Bytes.Length >= 3 AndAlso Bytes(0) = &HEF And Bytes(1) = &HBB And Bytes(2) = &HBF Then Return True
+            If Bytes.Length >= 3 AndAlso (Bytes(0) = &HEF And Bytes(1) = &HBB And Bytes(2) = &HBF) Then Return True
             If Not Bytes.Any(Function(b) b >= &H80) Then Return False
             Try
                 Call New UTF8Encoding(False, True).GetString(Bytes)
