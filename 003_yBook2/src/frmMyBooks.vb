@@ -71,6 +71,7 @@ Friend Class frmMyBooks
 	Private Sub cmdRead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRead.Click
 		' The caller opens the full path held in the focused item's tag.
 		SelectedFile = ListFiles.FocusedItem.Tag
+		SaveLocalSettings()
 		Me.DialogResult = System.Windows.Forms.DialogResult.OK
 		cDelay.DoEvents()
 	End Sub

@@ -12,8 +12,9 @@ Public Class MyBooksTests
     End Sub
 
     ''' <summary>
-    ''' Opened three times: scan, previews, rename and Read; Scan then Read at once, which reads the
-    ''' first file listed; closed with no choice. The reader takes mouse clicks after each close.
+    ''' Opened three times: a typed folder scanned, previews, rename and Read; Scan of the kept
+    ''' folder then Read at once, which reads the first file listed; closed with no choice. The
+    ''' reader takes mouse clicks after each close.
     ''' </summary>
     <Fact>
     Public Sub MyBooksScansPreviewsRenamesAndReads()
@@ -26,16 +27,19 @@ Public Class MyBooksTests
             Archive.CreateEntry("first.txt")
             Archive.CreateEntry("second.txt")
         End Using
-        Dim Nodes As String = "", Files As String = "", Entries As String = "", Preview As String = "", RtfPreview As String = "", Opened As Integer = 0
+        Dim Nodes As String = "", Files As String = "", Entries As String = "", Preview As String = "", RtfPreview As String = "", Reopened As String = "", Opened As Integer = 0
         Using Watcher As New DialogWatcher(Function(Dialog)
                                                If Not TypeOf Dialog Is Global.yBook2.frmMyBooks Then Return False
                                                Dim Books As Global.yBook2.frmMyBooks = Dialog
                                                Opened += 1
                                                If Opened = 2 Then
+                                                   Reopened = Books.txtBookPath.Text
                                                    Books.cmdScan.PerformClick()
                                                    Return DialogWatcher.Click(Dialog, "Read")
                                                End If
                                                If Opened = 3 Then Return False
+                                               Books.txtBookPath.Text = Root
+                                               Books.cmdScan.PerformClick()
                                                WaitFor(Function() Not Books.TimerDisplayClicked.Enabled, 5)
                                                RtfPreview = Books.txtPreview.Text
                                                Nodes = String.Join(",", Books.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
@@ -49,7 +53,7 @@ Public Class MyBooksTests
                                                Books.txtExt.Text = "txt"
                                                Books.cmdRename.PerformClick()
                                                Return DialogWatcher.Click(Dialog, "Read")
-                                           End Function), Reader As TestReader = StartReader(New String() {}, "MyBookPath=" & Root)
+                                           End Function), Reader As TestReader = StartReader(New String() {}, "MyBookPath=" & NewFolder())
             Reader.ToolStripMenuItem33.PerformClick()
             Assert.Equal("Austen,Novels,Unsorted Books", Nodes)
             Assert.Equal("first.txt,second.txt", Entries)
@@ -64,6 +68,7 @@ Public Class MyBooksTests
             ' The watcher marks a dialog it answered; the same form shown again is a new dialog.
             Reader.Field(Of Form)("MyBooks").Tag = Nothing
             Reader.ToolStripMenuItem33.PerformClick()
+            Assert.Equal(Root, Reopened)
             Assert.StartsWith("persuasion.rtf (", Reader.Text)
             Reader.Field(Of Form)("MyBooks").Tag = Nothing
             Reader.ToolStripMenuItem33.PerformClick()
