@@ -384,6 +384,7 @@ Partial Public Class clsLex
                 If cWord.Style <> CurrentStyle Then
                     CurrentStyle = cWord.Style
 
+                    If f IsNot Me.mvarRFont Then f.Dispose()
                     f = New Font(mvarRFont, CurrentStyle)
                 End If
 
@@ -391,6 +392,7 @@ Partial Public Class clsLex
                 ' Single.
                 cWord.Width = TextRenderer.MeasureText(cWord.Word.TrimEnd, f).Width
             Next
+            If f IsNot Me.mvarRFont Then f.Dispose()
 
             MeasureWords = True
         Catch ex As Exception
