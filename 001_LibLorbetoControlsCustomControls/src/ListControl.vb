@@ -239,7 +239,9 @@ Partial Public Class ListControl
         Try
             Dim NewHeight As Integer = GetRequiredBodyHeight()
             Dim NewWidth As Integer = GetRequiredWidth()
+            Dim OldB As Bitmap = B
             B = New Bitmap(NewWidth, NewHeight)
+            If OldB IsNot Nothing Then OldB.Dispose()
             PaintGrid()
             If BorderLess Then
                 ' FrameFit is raised only in borderless mode. It reports the full content size so
@@ -280,11 +282,11 @@ Partial Public Class ListControl
                 ElseIf Val = ValMax Then
                     BodyPosition = BgWidth - B.Height
                 Else
-                    ' The body offset is the scrolled fraction of the overflow, so it is zero or
-                    ' negative. With a 177 pixel background, a 400 pixel body and Val 45 of 91,
-                    ' the offset is (177 - 400) * 0.4945, about -110.
+                    ' The body moves the scrolled fraction of the way from just under the header
+                    ' to the bottom. With a 177 pixel background, a 23 pixel header, a 400 pixel
+                    ' body and Val 45 of 91, the offset is 23 + (177 - 400 - 23) * 0.4945, about -99.
                     Dim PercentageScrolled As Single = Val / ValMax
-                    BodyPosition = (BgWidth - B.Height) * PercentageScrolled
+                    BodyPosition = ScrollY + (BgWidth - B.Height - ScrollY) * PercentageScrolled
                 End If
             End If
             G.DrawImage(B, 0, BodyPosition)
@@ -503,7 +505,9 @@ Partial Public Class ListControl
             MyBrush.DashStyle = Drawing2D.DashStyle.Dot
             ' The row fill is 2 pixels taller than the row pitch. The next row, drawn later,
             ' covers the overlap.
-            G.FillRectangle(New SolidBrush(RowBG), 0, VertPos, B.Width - 1, MyFont.Height + 2)
+            Using RowFill As New SolidBrush(RowBG)
+                G.FillRectangle(RowFill, 0, VertPos, B.Width - 1, MyFont.Height + 2)
+            End Using
             ' Draw the cells
             For Each Cell As clsCell In Row.Cells
                 If Cell IsNot Nothing Then
@@ -520,6 +524,7 @@ Partial Public Class ListControl
                     OutputText = Cell.Text
                     HorzPos += WidthPadding / 2
                     If Index < Widths.Count Then
+                        If RowBrush IsNot DefaultTextBrush Then RowBrush.Dispose()
                         If Cell.FG = Nothing Then
                             RowBrush = DefaultTextBrush
                         Else
@@ -527,7 +532,9 @@ Partial Public Class ListControl
                         End If
 
                         If Cell.BG <> Nothing Then
-                            G.FillRectangle(New SolidBrush(Cell.BG), HorzPos, VertPos, Widths(Index).Width, MyFont.Height + 2)
+                            Using CellFill As New SolidBrush(Cell.BG)
+                                G.FillRectangle(CellFill, HorzPos, VertPos, Widths(Index).Width, MyFont.Height + 2)
+                            End Using
                         End If
                         ' Start with the text
                         CellOffset = GetOffset(Index, G.MeasureString(OutputText, MyFont).Width, Cell.Alignment)
@@ -542,6 +549,8 @@ Partial Public Class ListControl
             If RowNumber = mvarFocusedRow Then
                 G.DrawRectangle(MyBrush, 0, VertPos + 1, B.Width - 1, MyFont.Height - 1)
             End If
+            If RowBrush IsNot DefaultTextBrush Then RowBrush.Dispose()
+            MyBrush.Dispose()
 
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod())
@@ -576,11 +585,13 @@ Partial Public Class ListControl
     End Sub
 
     Private Sub CreateBackground()
+        Dim OldBackground As Image = PicDisplay.BackgroundImage
         Try
             PicDisplay.BackgroundImage = New Bitmap(ClientSize.Width, ClientSize.Height)
         Catch ex As Exception
             PicDisplay.BackgroundImage = New Bitmap(50, 50)
         End Try
+        If OldBackground IsNot Nothing Then OldBackground.Dispose()
     End Sub
 
     Public Sub SetupSort(ColNum As Integer, Order As SortOrder)

@@ -172,7 +172,7 @@ Public Class ListControlTests
             Dim BodyTop As Integer = H + 3
             For Value = 0 To 31
                 List.Bar.Value = Value
-                Dim Y As Integer = If(Value = 0, BodyTop, CInt((List.ClientSize.Height - 40 * H - 2) * CSng(Value / 31)))
+                Dim Y As Integer = CInt(BodyTop + (List.ClientSize.Height - 40 * H - 2 - BodyTop) * CSng(Value / 31))
                 Dim n As Integer = Math.Ceiling((BodyTop - Y) / H)
                 List.Mouse("Down", 5, Y + n * H + H \ 2)
                 Assert.Same(List(n), List.FocusedRow)
