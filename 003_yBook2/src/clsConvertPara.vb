@@ -151,7 +151,7 @@ Class clsConvertPara
       SeekAndReplace(TXTstring, vbTab & vbLf & vbTab & vbLf & "<center>* * *", vbTab & vbLf & "<center>* * *")
       SeekAndReplace(TXTstring, "<center>* * *", vbTab & vbLf & "<center>* * *" & vbTab & vbLf)
       ' Replacing Centred section markers with marker and empty paragraph lines
-      SeekAndReplace(TXTstring, vbTab & vbLf & "<center>* * *" & vbTab & vbLf, "")
+      SeekAndReplace(TXTstring, vbTab & vbLf & "<center>* * *" & vbTab & vbLf, vbTab & vbLf & "<center>* * *" & vbTab & vbLf & vbTab & vbLf)
 
       'Due to iso8859-1 code, cannot work out why Chr(150) and Chr(151) are not recognised, but work fine as themselves
       SeekAndReplace(TXTstring, "-", "- ")          'Not sure why I changed this, needed more for quick search than reader, but higher incidence of dash marking!

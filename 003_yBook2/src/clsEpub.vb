@@ -134,6 +134,7 @@ Friend Class clsImages
         ' Any error is logged and execution carries on with the next statement.
         On Error GoTo HandleError
         Dim EndPos As Integer, StartPos As Integer, TagLength As String
+        Dim RestLength As Integer
         Dim Tag As String
         Dim Filename As String
         Dim ImageTag As String
@@ -155,6 +156,9 @@ Friend Class clsImages
             ' an upper-case filename.
             Tag = UCase(Mid(LoadedString, StartPos, EndPos - StartPos + 1))
             Filename = ExtractFilename(Tag)
+            ' The search goes on after the tag's replacement, where the text that followed it now
+            ' starts.
+            RestLength = Len(LoadedString) - EndPos
             ' try to load
             If cFile.FileExists(SourcePath & Filename) Then
                 colImages.Add(SourcePath & Filename)
@@ -167,7 +171,7 @@ Friend Class clsImages
             Else : LoadedString = Left$(LoadedString, StartPos - 1) & Mid$(LoadedString, EndPos + 1)
             End If
 
-            StartPos = InStr(EndPos, UCase(LoadedString), ImageTag)
+            StartPos = InStr(Len(LoadedString) - RestLength + 1, UCase(LoadedString), ImageTag)
         Loop
         cLog.AddAction("Loaded " & colImages.Count & " images")
         LoadImagesFromList(colImages)
@@ -219,6 +223,10 @@ HandleError:
 
 
     Public Sub ClearAll()
+        For Each Img As PictureBox In ImgStore
+            If Img.Image IsNot Nothing Then Img.Image.Dispose()
+            Img.Dispose()
+        Next
         ImgStore.Clear()
     End Sub
 

@@ -468,14 +468,15 @@ Friend Class clsPDBConv
             FileIsOK = True
         Catch ex As Exception
             FileIsOK = False
+            FileClose()
             cLog.ShowMinorError(ex, Reflection.MethodBase.GetCurrentMethod, False)
             If IsEncrypted Then
                 MsgBox("You're welcome to email a copy of your PRC/PDB file to author@example.com for testing purposes.")
                 cFile.RunFile(cFile.PathOnly(Filename))
             End If
         End Try
-        NormalMouse()
 ExitSub:
+        NormalMouse()
         Return FileIsOK
     End Function
 

@@ -12,8 +12,9 @@ Class clsPrintPage
 
   Public Sub DisplayPage(ByRef cPS As clsPageSettings, ByRef B As Bitmap, cLex As SJLex.clsLex)
 
+    Dim G As Graphics = Nothing
     Try
-      Dim G As Graphics = Graphics.FromImage(B)
+      G = Graphics.FromImage(B)
 
       G.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias ' This assures smooth fonts
       G.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAliasGridFit
@@ -37,9 +38,12 @@ Class clsPrintPage
       G.DrawString(cPS.PageNumToShow, f, Brush, x, y)
 
       G.Dispose()
+      f.Dispose()
+      Brush.Dispose()
 
     Catch ex As Exception
       cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)
+      If G IsNot Nothing Then G.Dispose()
     End Try
 
   End Sub
@@ -140,6 +144,7 @@ Class clsPrintPage
       ' A new Font is only created when the style changes from one word to the next.
       If Word.Style <> CurrentStyle Then
         CurrentStyle = Word.Style
+        CurrentFont.Dispose()
         CurrentFont = New Font(cPS.TextFont, CurrentStyle)
       End If
 
@@ -173,6 +178,8 @@ Class clsPrintPage
         PartLength = 0
       End If
     Next
+    CurrentFont.Dispose()
+    TXTColour.Dispose()
   End Sub
 
   ''' <summary>

@@ -45,8 +45,8 @@ L0:
 
   Public Sub ShowOnStatus(StatusString As String)
     Try
-      Dim G As Graphics = fStatus.pb.CreateGraphics
       If fStatus IsNot Nothing Then
+        Dim G As Graphics = fStatus.pb.CreateGraphics
         ' Once fewer than 15 pixels remain for the next line, the box is wiped and writing
         ' restarts at the top.
         If CurrentY > (fStatus.pb.Height - 15) Then

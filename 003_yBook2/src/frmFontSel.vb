@@ -122,6 +122,7 @@ Friend Class frmFontSel
             f = New Font(Me.Font.FontFamily, Me.Font.Size)
             r.DrawSample(PicPreview, f, SystemColors.WindowText, SystemColors.Window, cLang.GetTranslation("No font selected"))
         End If
+        f.Dispose()
     End Sub
 
 End Class

@@ -199,8 +199,8 @@ Partial Friend Class frmMain
 		Dim TempFolder As String
 		Dim WrongFiletype As Boolean
 
-		' Loaded only becomes False when conversion gives an empty string or a load fails. The
-		' early GoTo exits and caught exceptions return it unchanged.
+		' Loaded only becomes False when conversion gives an empty string, a load fails or an
+		' exception is caught. The early GoTo exits return it unchanged.
 		Loaded = True
 		WordCount = 0
 
@@ -340,7 +340,7 @@ Partial Friend Class frmMain
 							cFile.ReadAsciiForced(Filename, FileString)
 							' The file is first read as ASCII. If it declares UTF-8, it is read
 							' again as Unicode.
-							If FileString.Contains("encoding=""UTF-8""") = True Then
+							If InStr(1, FileString, "encoding=""UTF-8""", CompareMethod.Text) > 0 Then
 								cFile.ReadUnicodeForced(Filename, FileString)
 							End If
 						End If
@@ -456,6 +456,7 @@ Partial Friend Class frmMain
 
 		Catch ex As Exception
 			cLog.AddAction(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+			Loaded = False
 		End Try
 
 		cStatus.UnloadStatus()
@@ -532,8 +533,9 @@ LoadEnd:
 			Dim iLastFrameTime As Integer = 10
 
 			Dim Last As New Bitmap(wC, h)
+			Dim Shown As Image = Page(1).Image
 			g = Graphics.FromImage(Last)
-			g.DrawImage(Page(1).Image, 0, 0)
+			g.DrawImage(Shown, 0, 0)
 			g.Dispose()
 
 			Dim d As New Bitmap(wC, h)
@@ -570,7 +572,10 @@ LoadEnd:
 			' The loop can stop short of wC, so the finished page is set explicitly. For example,
 			' wC 305 with step 10 stops at i = 300.
 			Page(1).Image = Debug1
-
+			' The frame, the snapshot and the page that was shown are no longer on screen.
+			d.Dispose()
+			Last.Dispose()
+			Shown.Dispose()
 
 		End If
 	End Sub
@@ -606,8 +611,9 @@ LoadEnd:
 
 
 			Dim Last As New Bitmap(wC, h)
+			Dim Shown As Image = Page(0).Image
 			g = Graphics.FromImage(Last)
-			g.DrawImage(Page(0).Image, 0, 0)
+			g.DrawImage(Shown, 0, 0)
 			g.Dispose()
 
 			Dim d As New Bitmap(wC, h)
@@ -636,7 +642,9 @@ LoadEnd:
 			Next
 
 			Page(0).Image = Debug1
-
+			d.Dispose()
+			Last.Dispose()
+			Shown.Dispose()
 
 		End If
 	End Sub

@@ -45,8 +45,9 @@ Partial Friend Class frmMain
         OldPage = New Bitmap(PageW, PageH)
         ' Snapshot the current page before the loop, because Page(WhichPage).Image is replaced by
         ' the animation frame on every pass.
+        Dim Shown As Image = Page(WhichPage).Image
         G = Graphics.FromImage(OldPage)
-        G.DrawImage(Page(WhichPage).Image, 0, 0)
+        G.DrawImage(Shown, 0, 0)
         G.Dispose()
 
 
@@ -78,6 +79,9 @@ Partial Friend Class frmMain
 
         ' now put the new page in place
         Page(WhichPage).Image = PageCopy
+        NewPage.Dispose()
+        OldPage.Dispose()
+        Shown.Dispose()
     End Sub
 
     Private Sub TurnRightPageToPrev()
@@ -115,8 +119,9 @@ Partial Friend Class frmMain
         sleeptime = 10
         ' capture an image of the right page with the text
         OldPage = New Bitmap(PageW, PageH)
+        Dim Shown As Image = Page(WhichPage).Image
         G = Graphics.FromImage(OldPage)
-        G.DrawImage(Page(WhichPage).Image, 0, 0)
+        G.DrawImage(Shown, 0, 0)
         G.Dispose()
 
 
@@ -142,6 +147,9 @@ Partial Friend Class frmMain
 
         ' now put the new page in place
         Page(WhichPage).Image = PageCopy
+        NewPage.Dispose()
+        OldPage.Dispose()
+        Shown.Dispose()
     End Sub
 
     Private Sub SinglePageNext()
@@ -757,6 +765,8 @@ ErrHandler:
         Working = False
         Return
 ErrHandler:
+        cLog.AddAction(Err.Description, System.Reflection.MethodBase.GetCurrentMethod())
+        NoShape()
         Working = False
     End Sub
 

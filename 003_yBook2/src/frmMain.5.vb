@@ -504,7 +504,8 @@ Private Sub ShowSettings()
 
   Dim I As Integer
   For I = 0 To 3
-    frm.SetTexture(I, Tiles(I).Image)
+    ' A tile whose file is missing, or every tile with textures off, has no slot to show.
+    If Tiles(I) IsNot Nothing Then frm.SetTexture(I, Tiles(I).Image)
   Next
 
   If frm.ShowDialog() = DialogResult.OK Then

@@ -143,6 +143,7 @@ Partial Friend Class frmMain
             Working = False
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod())
+            Working = False
         End Try
     End Sub
 
@@ -348,7 +349,6 @@ L0:
             iX2 = picPageLoc.ClientSize.Width / 100 * iLoc
             iY2 = 0
             g.DrawLine(New Pen(SystemColors.ButtonShadow, 3), iX1, iY1, iX2, iY2)
-            g.Dispose()
             ' The two edge strips always add up to the 20-pixel width of their bitmaps. At 25% the
             ' widths are 5 and 15.
             picLeftThickness.Width = 0.2R * iLoc
@@ -359,6 +359,7 @@ L0:
             picRightThickness.Width = 19
 
         End If
+        g.Dispose()
     End Sub
 
     Private Sub CreateLeftRightThicknessPanels()

@@ -69,7 +69,9 @@ Friend Class frmMyBooks
 	End Sub
 	
 	Private Sub cmdRead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRead.Click
-		' The caller opens the full path held in the focused item's tag.
+		' The caller opens the full path held in the focused item's tag; with no file focused there
+		' is nothing to read.
+		If ListFiles.FocusedItem Is Nothing Then Exit Sub
 		SelectedFile = ListFiles.FocusedItem.Tag
 		SaveLocalSettings()
 		Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -210,7 +212,8 @@ Errsub:
 		' "John Smith" becomes "John, Smith".
 		If InStr(txtAuthor.Text, ",") = 0 Then
 			k = InStrRev(txtAuthor.Text, " ")
-			txtAuthor.Text = Strings.Left(txtAuthor.Text, k - 1) & ", " & Mid(txtAuthor.Text, k + 1)
+			' A one-word author has no last word to set apart.
+			If k > 0 Then txtAuthor.Text = Strings.Left(txtAuthor.Text, k - 1) & ", " & Mid(txtAuthor.Text, k + 1)
 		End If
 	End Sub
 	
@@ -457,7 +460,7 @@ Errsub:
         mFilenames.Clear()
 		If TreeView1.Nodes.Count > 0 Then
 			TreeView1.SelectedNode = Nothing
-			TreeView1.SelectedNode = TreeView1.Nodes(1)
+			TreeView1.SelectedNode = TreeView1.Nodes(0)
 		End If
 		cSubs.NormalMouse()
 

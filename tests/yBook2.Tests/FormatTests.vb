@@ -79,13 +79,13 @@ Public Class FormatTests
     <Fact>
     Public Sub HtmlKeepsBoldItalicUnderlineAndCentreAndDropsHeadTagsAndEntities()
         Dim Book As String = MakeBook("book.html", "<html><head><title>Hidden title</title></head><body><center>The Tale</center>" & vbLf &
-            "<p>Some <b>bold</b>, <i>italic</i> and <u>underlined</u> words &amp; an &eacute;.</p><p>Next<br/>line</p></body></html>")
+            "<p>Some <b>bold</b>, <i>italic</i> and <u>underlined</u> words &amp; an &eacute;.</p><p>Next<br/>line</p><center>***</center><p>End.</p></body></html>")
         Using Reader As TestReader = StartReader(Book)
             Dim Text As String = Flat()
             Assert.DoesNotContain("Hidden", Text)
             Assert.DoesNotContain("<", Text)
             Assert.Contains("words & an é.", Text)
-            Assert.Equal("The/Regular/C Tale/Regular/C bold,/Bold italic/Italic underlined/Underline", Styles())
+            Assert.Equal("The/Regular/C Tale/Regular/C bold,/Bold italic/Italic underlined/Underline */Regular/C */Regular/C */Regular/C", Styles())
         End Using
     End Sub
 

@@ -12,9 +12,10 @@ Public Class MyBooksTests
     End Sub
 
     ''' <summary>
-    ''' Opened three times: a typed folder scanned, previews, rename and Read; Scan of the kept
-    ''' folder then Read at once, which reads the first file listed; closed with no choice. The
-    ''' reader takes mouse clicks after each close.
+    ''' Opened three times: a typed folder scanned, previews, the comma on a one-word author, rename
+    ''' and Read; the kept folder shown, then Scan of a folder with no subfolders and Read at once,
+    ''' which reads the first file listed; Read in an empty folder, which stays open, then closed
+    ''' with no choice. The reader takes mouse clicks after each close.
     ''' </summary>
     <Fact>
     Public Sub MyBooksScansPreviewsRenamesAndReads()
@@ -27,27 +28,39 @@ Public Class MyBooksTests
             Archive.CreateEntry("first.txt")
             Archive.CreateEntry("second.txt")
         End Using
-        Dim Nodes As String = "", Files As String = "", Entries As String = "", Preview As String = "", RtfPreview As String = "", Reopened As String = "", Opened As Integer = 0
+        Dim Flat As String = NewFolder()
+        File.WriteAllText(Path.Combine(Flat, "flat.txt"), Paragraphs(30))
+        Dim Nodes As String = "", Files As String = "", Entries As String = "", Preview As String = "", RtfPreview As String = "", Reopened As String = "", Toggled As String = "", Opened As Integer = 0, StayedOpen As Boolean = False
         Using Watcher As New DialogWatcher(Function(Dialog)
                                                If Not TypeOf Dialog Is Global.yBook2.frmMyBooks Then Return False
                                                Dim Books As Global.yBook2.frmMyBooks = Dialog
                                                Opened += 1
                                                If Opened = 2 Then
                                                    Reopened = Books.txtBookPath.Text
+                                                   Books.txtBookPath.Text = Flat
                                                    Books.cmdScan.PerformClick()
                                                    Return DialogWatcher.Click(Dialog, "Read")
                                                End If
-                                               If Opened = 3 Then Return False
+                                               If Opened = 3 Then
+                                                   Books.txtBookPath.Text = NewFolder()
+                                                   Books.cmdScan.PerformClick()
+                                                   Books.cmdRead.PerformClick()
+                                                   StayedOpen = Books.Visible
+                                                   Return False
+                                               End If
                                                Books.txtBookPath.Text = Root
                                                Books.cmdScan.PerformClick()
-                                               WaitFor(Function() Not Books.TimerDisplayClicked.Enabled, 5)
-                                               RtfPreview = Books.txtPreview.Text
                                                Nodes = String.Join(",", Books.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                                               ClickNode(Books, "Novels")
+                                               RtfPreview = Books.txtPreview.Text
                                                ClickNode(Books, "Unsorted Books")
                                                Entries = String.Join(",", Books.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                                                ClickNode(Books, "Austen")
                                                Files = String.Join(",", Books.ListFiles.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                                                Preview = Books.txtPreview.Text
+                                               Books.txtAuthor.Text = "Austen"
+                                               Books.cmdToggleComma.PerformClick()
+                                               Toggled = Books.txtAuthor.Text
                                                Books.txtAuthor.Text = "Jane Austen"
                                                Books.txtTitle.Text = "Emma"
                                                Books.txtExt.Text = "txt"
@@ -61,6 +74,7 @@ Public Class MyBooksTests
             Assert.StartsWith("Emma Woodhouse, handsome, clever, and rich.", Preview)
             Assert.StartsWith("Anne Elliot of Kellynch Hall.", RtfPreview)
             Assert.DoesNotContain("{\rtf", RtfPreview)
+            Assert.Equal("Austen", Toggled)
             Assert.True(File.Exists(Path.Combine(Root, "Austen", "Jane Austen - Emma.txt")))
             Assert.StartsWith("Jane Austen - Emma.txt (", Reader.Text)
             Dim Pages() As PictureBox = Reader.Field(Of PictureBox())("Page")
@@ -69,17 +83,18 @@ Public Class MyBooksTests
             Reader.Field(Of Form)("MyBooks").Tag = Nothing
             Reader.ToolStripMenuItem33.PerformClick()
             Assert.Equal(Root, Reopened)
-            Assert.StartsWith("persuasion.rtf (", Reader.Text)
+            Assert.StartsWith("flat.txt (", Reader.Text)
             Reader.Field(Of Form)("MyBooks").Tag = Nothing
             Reader.ToolStripMenuItem33.PerformClick()
-            Assert.StartsWith("persuasion.rtf (", Reader.Text)
+            Assert.True(StayedOpen)
+            Assert.StartsWith("flat.txt (", Reader.Text)
             Assert.True(ClickTurnsThePage(Reader, Pages(1)))
         End Using
     End Sub
 
     <Fact>
     Public Sub ExportsWriteTheTextAndImagesAndDeleteErasesTheBook()
-        Dim Book As String = MakeBook("pictured.html", "<p>A <b>pictured</b> book.</p><img src=""PIC.JPG"">")
+        Dim Book As String = MakeBook("pictured.html", "<p>A <b>pictured</b> book.</p><img src=""PIC.JPG""><img src=""PIC.JPG"">")
         File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "newtile1.jpg"), Path.Combine(Path.GetDirectoryName(Book), "PIC.JPG"))
         Dim Saved As String = NewFolder()
         Using Watcher As New DialogWatcher(Function(Dialog)
@@ -92,7 +107,7 @@ Public Class MyBooksTests
             Reader.tsmExportText.PerformClick()
             Assert.Contains("<B>pictured</B> book.", File.ReadAllText(Book & ".ybtxt"))
             Reader.tsmExportImages.PerformClick()
-            Assert.True(File.Exists(Path.Combine(Saved, "image1.png")))
+            Assert.True(File.Exists(Path.Combine(Saved, "image2.png")))
             Reader.tsmDelete.PerformClick()
             Assert.False(File.Exists(Book))
             Assert.Equal("yBook2 (Unregistered Version)", Reader.Text)

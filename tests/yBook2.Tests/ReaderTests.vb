@@ -7,8 +7,8 @@ Public Class ReaderTests
     ''' <summary>
     ''' A book of 40 paragraphs; paragraphs 5, 20 and 35 hold the word "zebra".
     ''' </summary>
-    Private Shared Function LongBook() As String
-        Return MakeBook("long.txt", Paragraphs(40, Function(i) If(i Mod 15 = 5, "A zebra. ", "")))
+    Private Shared Function LongBook(Optional ByVal Name As String = "long.txt") As String
+        Return MakeBook(Name, Paragraphs(40, Function(i) If(i Mod 15 = 5, "A zebra. ", "")))
     End Function
 
     Private Shared Function PageOf(ByVal Word As String, ByVal Occurrence As Integer) As Integer
@@ -163,6 +163,9 @@ Public Class ReaderTests
 
     <Fact>
     Public Sub PageSetupStoresItsChoicesAndLaysTheBookOutAgain()
+        ' The reader starts without the fourth texture's file.
+        Dim Tile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "newtile4.jpg")
+        File.Move(Tile, Tile & ".gone")
         Using Watcher As New DialogWatcher(Function(Dialog)
                                                Dim Setup As Global.yBook2.frmPageSetup = Dialog
                                                Setup.nudLeft.Value = 120
@@ -170,6 +173,7 @@ Public Class ReaderTests
                                                Setup.chkNoLocation.Checked = True
                                                Return DialogWatcher.Click(Dialog, "OK")
                                            End Function), Reader As TestReader = StartReader(LongBook())
+            File.Move(Tile & ".gone", Tile)
             Dim Width As Single = Lex.cLex.MaxSentenceLength
             Reader.tsmPageSetup.PerformClick()
             Assert.Equal(Width - 100, Lex.cLex.MaxSentenceLength)
@@ -182,7 +186,7 @@ Public Class ReaderTests
 
     <Fact>
     Public Sub BookmarksComeBackOnReopenAndEraseAllEmptiesThem()
-        Dim Book As String = LongBook()
+        Dim Book As String = LongBook("long, with a comma.txt")
         Using Watcher As New DialogWatcher(Function(Dialog) DialogWatcher.Click(Dialog, "Yes")), Reader As TestReader = StartReader(Book)
             Reader.Press(Keys.Right)
             Reader.Press(Keys.Right)

@@ -31,7 +31,9 @@ Namespace LibLorbetoWin
                 G.Clear(BackColour)
                 G.DrawString(Text, SampleFont, Brush, 2, (Sample.Height - SampleFont.GetHeight(G)) / 2)
             End Using
+            Dim Shown As Image = Box.Image
             Box.Image = Sample
+            If Shown IsNot Nothing Then Shown.Dispose()
         End Sub
     End Class
 
