@@ -287,7 +287,9 @@ Private Sub LoadCover(ByVal BaseFileName As String)
   If cFile.FileExists(TestFilename) Then
     cLog.AddAction("Loading cover image")
     CoverPic.BackgroundImageLayout = ImageLayout.None
+    Dim OldCover As Image = CoverPic.BackgroundImage
     CoverPic.BackgroundImage = Image.FromFile(TestFilename)
+    If OldCover IsNot Nothing Then OldCover.Dispose()
     PicLoaded = True
   Else
     CoverPic.Image = Nothing

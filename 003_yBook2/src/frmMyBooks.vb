@@ -180,8 +180,11 @@ Friend Class frmMyBooks
 				mNewFilename = Replace(mOldFilename, mOldFileOnly, mNewFileOnly, , , vbTextCompare)
 				If Not cFile.FileExists(mNewFilename) Then
 					Rename(mOldFilename, mNewFilename)
-					ListFiles.Items(iLoop).Tag = mNewFilename
-					ListFiles.Items(iLoop).Text = mNewFileOnly
+					' A rename that failed leaves the item naming the file as it still is.
+					If cFile.FileExists(mNewFilename) Then
+						ListFiles.Items(iLoop).Tag = mNewFilename
+						ListFiles.Items(iLoop).Text = mNewFileOnly
+					End If
 				End If
 			End If
 		Next iLoop 
@@ -290,6 +293,7 @@ Errsub:
         mNewName = cFile.PathOnly(Me.ListFiles.FocusedItem.Tag) & Label
         If cFile.FileExists(mNewName) Then
             MsgBox("New filename already exists")
+            eventArgs.CancelEdit = True
         Else
             Rename(Me.ListFiles.FocusedItem.Tag, mNewName)
             Me.ListFiles.FocusedItem.Tag = mNewName
@@ -319,6 +323,9 @@ Errsub:
         ' inside the temp folder.
         If Not IsInsideFolder(mTempPath, Item.Text) Then Exit Sub
         Dim mUnZip As New LibLorbeto.clsUnZip(Item.Tag)
+        ' The image shown is let go first, so its file can be unpacked again.
+        If Me.Image1.Image IsNot Nothing Then Me.Image1.Image.Dispose()
+        Me.Image1.Image = Nothing
         If mUnZip.UnPack(Item.Text, mTempPath) Then
             Me.Image1.Image = Image.FromFile(mTempPath & "\" & Item.Text)
         End If
@@ -349,8 +356,9 @@ Errsub:
 
         ' Under Mono the clicked node is not yet the selected one when this event comes.
         TreeView1.SelectedNode = Node
-        ' With Sticky checked, the author stays the same across folder clicks.
-        If Node.Tag = "" And chkStick.CheckState <> System.Windows.Forms.CheckState.Checked Then
+        ' A folder names its author; with Sticky checked, the author stays the same across folder
+        ' clicks.
+        If Node.Tag <> "*UNSORTED*" And chkStick.CheckState <> System.Windows.Forms.CheckState.Checked Then
             txtAuthor.Text = Node.Text
         End If
 
@@ -447,7 +455,7 @@ Errsub:
             a = Split(mFilenames(iLoop), "\")
             iTop = UBound(a)
             If iTop > 1 Then
-                mParent = a(iTop - 1)
+                mParent = a(iTop - 2)
                 iCur = TreeView1.Nodes.Item(mParent).Index
                 mNode = TreeView1.Nodes.Insert(iCur, a(iTop - 1), a(iTop - 1))
             Else
@@ -480,6 +488,7 @@ Errsub:
         On Error Resume Next
 
         ListView1.Items.Clear()
+        If Image1.Image IsNot Nothing Then Image1.Image.Dispose()
         Image1.Image = Nothing
 
         ' Archives show their entry list instead of a text preview. Only the first .jpg or .gif
