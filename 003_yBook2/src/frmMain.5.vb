@@ -506,7 +506,7 @@ Private Sub ShowSettings()
 
   Dim I As Integer
   For I = 0 To 3
-    ' A tile whose file is missing, or every tile with textures off, has no slot to show.
+    ' No tile is loaded when its file is missing or textures are off.
     If Tiles(I) IsNot Nothing Then frm.SetTexture(I, Tiles(I).Image)
   Next
 
