@@ -674,7 +674,7 @@ Partial Public Class ListControl
     End Function
 #End Region
 #Region "Event Handlers"
-    Private Sub ScrollBar1_ValueChanged(sender As Object, e As EventArgs) Handles CustomScrollbar1.ValueChanged
+    Private Sub CustomScrollbar1_ValueChanged(sender As Object, e As EventArgs) Handles CustomScrollbar1.ValueChanged
         PaintGrid()
     End Sub
 
@@ -770,7 +770,7 @@ Partial Public Class ListControl
         Return keyData = Keys.Up Or keyData = Keys.Down Or MyBase.IsInputKey(keyData)
     End Function
 
-    Private Sub me_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
+    Private Sub ListControl_KeyDown(sender As Object, e As KeyEventArgs) Handles Me.KeyDown
         Dim RedrawBody As Boolean
         If e.KeyCode = Keys.Down Then
             ' Focus is clamped to the list. On an empty list, Down leaves it at -1 and Up sets it
@@ -828,7 +828,7 @@ Partial Public Class ListControl
         End If
     End Sub
 
-    Private Sub PicDisplay_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
+    Private Sub ListControl_MouseWheel(sender As Object, e As MouseEventArgs) Handles Me.MouseWheel
         ' A positive delta scrolls up, moving by LargeChange per wheel event.
         If e.Delta > 0 Then
             CustomScrollbar1.Value -= CustomScrollbar1.LargeChange

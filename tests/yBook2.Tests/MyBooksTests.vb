@@ -6,8 +6,8 @@ Imports System.Reflection
 ''' </summary>
 Public Class MyBooksTests
     Private Shared Sub ClickNode(ByVal Books As Global.yBook2.frmMyBooks, ByVal Name As String)
-        Dim Node As TreeNode = Books.TreeView1.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = Name)
-        GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Books.TreeView1, {New TreeNodeMouseClickEventArgs(Node, MouseButtons.Left, 1, 0, 0)})
+        Dim Node As TreeNode = Books.TreeFolders.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = Name)
+        GetType(TreeView).GetMethod("OnNodeMouseClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Books.TreeFolders, {New TreeNodeMouseClickEventArgs(Node, MouseButtons.Left, 1, 0, 0)})
         WaitFor(Function() Not Books.TimerDisplayClicked.Enabled, 5)
     End Sub
 
@@ -50,11 +50,11 @@ Public Class MyBooksTests
                                                End If
                                                Books.txtBookPath.Text = Root
                                                Books.cmdScan.PerformClick()
-                                               Nodes = String.Join(",", Books.TreeView1.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
+                                               Nodes = String.Join(",", Books.TreeFolders.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
                                                ClickNode(Books, "Novels")
                                                RtfPreview = Books.txtPreview.Text
                                                ClickNode(Books, "Unsorted Books")
-                                               Entries = String.Join(",", Books.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                                               Entries = String.Join(",", Books.ListZipContents.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                                                ClickNode(Books, "Austen")
                                                Files = String.Join(",", Books.ListFiles.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
                                                Preview = Books.txtPreview.Text
@@ -67,7 +67,7 @@ Public Class MyBooksTests
                                                Books.cmdRename.PerformClick()
                                                Return DialogWatcher.Click(Dialog, "Read")
                                            End Function), Reader As TestReader = StartReader(New String() {}, "MyBookPath=" & NewFolder())
-            Reader.ToolStripMenuItem33.PerformClick()
+            Reader.tsmMyBooks.PerformClick()
             Assert.Equal("Austen,Novels,Unsorted Books", Nodes)
             Assert.Equal("first.txt,second.txt", Entries)
             Assert.Equal("emma.txt", Files)
@@ -81,11 +81,11 @@ Public Class MyBooksTests
             Assert.True(ClickTurnsThePage(Reader, Pages(1)))
             ' The watcher marks a dialog it answered; the same form shown again is a new dialog.
             Reader.Field(Of Form)("MyBooks").Tag = Nothing
-            Reader.ToolStripMenuItem33.PerformClick()
+            Reader.tsmMyBooks.PerformClick()
             Assert.Equal(Root, Reopened)
             Assert.StartsWith("flat.txt (", Reader.Text)
             Reader.Field(Of Form)("MyBooks").Tag = Nothing
-            Reader.ToolStripMenuItem33.PerformClick()
+            Reader.tsmMyBooks.PerformClick()
             Assert.True(StayedOpen)
             Assert.StartsWith("flat.txt (", Reader.Text)
             Assert.True(ClickTurnsThePage(Reader, Pages(1)))

@@ -398,7 +398,7 @@ ErrHandler:
         Resume Next
     End Sub
 
-    Public Sub mnuGoto_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem20.Click
+    Public Sub mnuGoto_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tsmGotoPage.Click
         GotoPage()
     End Sub
 

@@ -2,12 +2,12 @@ Partial Class frmMain
     Inherits System.Windows.Forms.Form
 
     Friend WithEvents ctxRightClick As System.Windows.Forms.ContextMenuStrip
-    Public WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmBookmark As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmSetBookmark As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmJumpToBookmark As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents tsmEraseAllBookmarks As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmFile As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmLoad As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmReadFromClipboard As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmPrint As System.Windows.Forms.ToolStripMenuItem
@@ -20,14 +20,14 @@ Partial Class frmMain
     Public WithEvents tsmPageSetup As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmChangeFont As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
-    Public WithEvents ToolStripMenuItem16 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents ToolStripMenuItem17 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents ToolStripMenuItem18 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents ToolStripMenuItem19 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents ToolStripMenuItem20 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmSearch As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmEnterSearchTerm As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmFindNext As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmFindPrev As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmGotoPage As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents tsmCopyToClipboard As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents ToolStripMenuItem22 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmFormatting As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmFormatPara As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmJustify As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmIndentPara As System.Windows.Forms.ToolStripMenuItem
@@ -35,11 +35,11 @@ Partial Class frmMain
     Public WithEvents tsmUseSmartQuotes As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmDoubleSpace As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
-    Public WithEvents ToolStripMenuItem29 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents ToolStripMenuItem30 As System.Windows.Forms.ToolStripMenuItem
-    Public WithEvents ToolStripMenuItem31 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmLanguage As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmEnglish As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmSpanish As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
-    Public WithEvents ToolStripMenuItem33 As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents tsmMyBooks As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents tsmGut As System.Windows.Forms.ToolStripMenuItem
     Public WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
     Public WithEvents tsmToggleMenu As System.Windows.Forms.ToolStripMenuItem

@@ -15,12 +15,12 @@ Partial Class frmMain
         Me.lblLanguages = New System.Windows.Forms.Label()
         Me.fraRight = New System.Windows.Forms.Panel()
         Me.ctxRightClick = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmBookmark = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmSetBookmark = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmJumpToBookmark = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator1 = New System.Windows.Forms.ToolStripSeparator()
         Me.tsmEraseAllBookmarks = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem5 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmFile = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmLoad = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmReadFromClipboard = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmPrint = New System.Windows.Forms.ToolStripMenuItem()
@@ -33,7 +33,7 @@ Partial Class frmMain
         Me.ToolStripSeparator2 = New System.Windows.Forms.ToolStripSeparator()
         Me.tsmDelete = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmPageSetup = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem22 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmFormatting = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmFormatPara = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmJustify = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmIndentPara = New System.Windows.Forms.ToolStripMenuItem()
@@ -42,20 +42,20 @@ Partial Class frmMain
         Me.tsmDoubleSpace = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmChangeFont = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator3 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripMenuItem16 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem17 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem18 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem19 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem20 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmSearch = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmEnterSearchTerm = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmFindNext = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmFindPrev = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmGotoPage = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator4 = New System.Windows.Forms.ToolStripSeparator()
         Me.tsmCopyToClipboard = New System.Windows.Forms.ToolStripMenuItem()
         Me.ViewFileAsHTMLToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator6 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripMenuItem29 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem30 = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ToolStripMenuItem31 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmLanguage = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmEnglish = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmSpanish = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator7 = New System.Windows.Forms.ToolStripSeparator()
-        Me.ToolStripMenuItem33 = New System.Windows.Forms.ToolStripMenuItem()
+        Me.tsmMyBooks = New System.Windows.Forms.ToolStripMenuItem()
         Me.tsmGut = New System.Windows.Forms.ToolStripMenuItem()
         Me.ToolStripSeparator8 = New System.Windows.Forms.ToolStripSeparator()
         Me.tsmToggleMenu = New System.Windows.Forms.ToolStripMenuItem()
@@ -169,16 +169,16 @@ Partial Class frmMain
         '
         'ctxRightClick
         '
-        Me.ctxRightClick.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem1, Me.ToolStripMenuItem5, Me.tsmPageSetup, Me.ToolStripMenuItem22, Me.tsmChangeFont, Me.ToolStripSeparator3, Me.ToolStripMenuItem16, Me.ToolStripSeparator4, Me.tsmCopyToClipboard, Me.ViewFileAsHTMLToolStripMenuItem, Me.ToolStripSeparator6, Me.ToolStripMenuItem29, Me.ToolStripSeparator7, Me.ToolStripMenuItem33, Me.tsmGut, Me.ToolStripSeparator8, Me.tsmToggleMenu, Me.ToolStripSeparator9, Me.tsmHelp, Me.tsmAbout, Me.tsmCheckForUpdate, Me.DebugToolStripMenuItem, Me.ToolStripSeparator15, Me.RegisterToolStripMenuItem, Me.tsmExit})
-        Me.ctxRightClick.Name = "ContextMenuStrip1"
+        Me.ctxRightClick.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmBookmark, Me.tsmFile, Me.tsmPageSetup, Me.tsmFormatting, Me.tsmChangeFont, Me.ToolStripSeparator3, Me.tsmSearch, Me.ToolStripSeparator4, Me.tsmCopyToClipboard, Me.ViewFileAsHTMLToolStripMenuItem, Me.ToolStripSeparator6, Me.tsmLanguage, Me.ToolStripSeparator7, Me.tsmMyBooks, Me.tsmGut, Me.ToolStripSeparator8, Me.tsmToggleMenu, Me.ToolStripSeparator9, Me.tsmHelp, Me.tsmAbout, Me.tsmCheckForUpdate, Me.DebugToolStripMenuItem, Me.ToolStripSeparator15, Me.RegisterToolStripMenuItem, Me.tsmExit})
+        Me.ctxRightClick.Name = "ctxRightClick"
         Me.ctxRightClick.Size = New System.Drawing.Size(302, 514)
         '
-        'ToolStripMenuItem1
+        'tsmBookmark
         '
-        Me.ToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmSetBookmark, Me.tsmJumpToBookmark, Me.ToolStripSeparator1, Me.tsmEraseAllBookmarks})
-        Me.ToolStripMenuItem1.Name = "ToolStripMenuItem1"
-        Me.ToolStripMenuItem1.Size = New System.Drawing.Size(301, 26)
-        Me.ToolStripMenuItem1.Text = "Bookmark"
+        Me.tsmBookmark.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmSetBookmark, Me.tsmJumpToBookmark, Me.ToolStripSeparator1, Me.tsmEraseAllBookmarks})
+        Me.tsmBookmark.Name = "tsmBookmark"
+        Me.tsmBookmark.Size = New System.Drawing.Size(301, 26)
+        Me.tsmBookmark.Text = "Bookmark"
         '
         'tsmSetBookmark
         '
@@ -203,12 +203,12 @@ Partial Class frmMain
         Me.tsmEraseAllBookmarks.Size = New System.Drawing.Size(221, 26)
         Me.tsmEraseAllBookmarks.Text = "Erase All Bookmarks"
         '
-        'ToolStripMenuItem5
+        'tsmFile
         '
-        Me.ToolStripMenuItem5.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmLoad, Me.tsmReadFromClipboard, Me.tsmPrint, Me.tsmExport, Me.tsmCreateEbook, Me.tsmOpenFolder, Me.tsmAutoLoadMostRecent, Me.ToolStripSeparator2, Me.tsmDelete})
-        Me.ToolStripMenuItem5.Name = "ToolStripMenuItem5"
-        Me.ToolStripMenuItem5.Size = New System.Drawing.Size(301, 26)
-        Me.ToolStripMenuItem5.Text = "File"
+        Me.tsmFile.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmLoad, Me.tsmReadFromClipboard, Me.tsmPrint, Me.tsmExport, Me.tsmCreateEbook, Me.tsmOpenFolder, Me.tsmAutoLoadMostRecent, Me.ToolStripSeparator2, Me.tsmDelete})
+        Me.tsmFile.Name = "tsmFile"
+        Me.tsmFile.Size = New System.Drawing.Size(301, 26)
+        Me.tsmFile.Text = "File"
         '
         'tsmLoad
         '
@@ -284,12 +284,12 @@ Partial Class frmMain
         Me.tsmPageSetup.Size = New System.Drawing.Size(301, 26)
         Me.tsmPageSetup.Text = "Page Setup"
         '
-        'ToolStripMenuItem22
+        'tsmFormatting
         '
-        Me.ToolStripMenuItem22.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmFormatPara, Me.tsmJustify, Me.tsmIndentPara, Me.tsmUnderscoreToItal, Me.tsmUseSmartQuotes, Me.tsmDoubleSpace})
-        Me.ToolStripMenuItem22.Name = "ToolStripMenuItem22"
-        Me.ToolStripMenuItem22.Size = New System.Drawing.Size(301, 26)
-        Me.ToolStripMenuItem22.Text = "Formatting"
+        Me.tsmFormatting.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmFormatPara, Me.tsmJustify, Me.tsmIndentPara, Me.tsmUnderscoreToItal, Me.tsmUseSmartQuotes, Me.tsmDoubleSpace})
+        Me.tsmFormatting.Name = "tsmFormatting"
+        Me.tsmFormatting.Size = New System.Drawing.Size(301, 26)
+        Me.tsmFormatting.Text = "Formatting"
         '
         'tsmFormatPara
         '
@@ -342,36 +342,36 @@ Partial Class frmMain
         Me.ToolStripSeparator3.Name = "ToolStripSeparator3"
         Me.ToolStripSeparator3.Size = New System.Drawing.Size(298, 6)
         '
-        'ToolStripMenuItem16
+        'tsmSearch
         '
-        Me.ToolStripMenuItem16.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem17, Me.ToolStripMenuItem18, Me.ToolStripMenuItem19, Me.ToolStripMenuItem20})
-        Me.ToolStripMenuItem16.Name = "ToolStripMenuItem16"
-        Me.ToolStripMenuItem16.Size = New System.Drawing.Size(301, 26)
-        Me.ToolStripMenuItem16.Text = "Search"
+        Me.tsmSearch.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmEnterSearchTerm, Me.tsmFindNext, Me.tsmFindPrev, Me.tsmGotoPage})
+        Me.tsmSearch.Name = "tsmSearch"
+        Me.tsmSearch.Size = New System.Drawing.Size(301, 26)
+        Me.tsmSearch.Text = "Search"
         '
-        'ToolStripMenuItem17
+        'tsmEnterSearchTerm
         '
-        Me.ToolStripMenuItem17.Name = "ToolStripMenuItem17"
-        Me.ToolStripMenuItem17.Size = New System.Drawing.Size(244, 26)
-        Me.ToolStripMenuItem17.Text = "Enter search term"
+        Me.tsmEnterSearchTerm.Name = "tsmEnterSearchTerm"
+        Me.tsmEnterSearchTerm.Size = New System.Drawing.Size(244, 26)
+        Me.tsmEnterSearchTerm.Text = "Enter search term"
         '
-        'ToolStripMenuItem18
+        'tsmFindNext
         '
-        Me.ToolStripMenuItem18.Name = "ToolStripMenuItem18"
-        Me.ToolStripMenuItem18.Size = New System.Drawing.Size(244, 26)
-        Me.ToolStripMenuItem18.Text = "Find Next Match (N)"
+        Me.tsmFindNext.Name = "tsmFindNext"
+        Me.tsmFindNext.Size = New System.Drawing.Size(244, 26)
+        Me.tsmFindNext.Text = "Find Next Match (N)"
         '
-        'ToolStripMenuItem19
+        'tsmFindPrev
         '
-        Me.ToolStripMenuItem19.Name = "ToolStripMenuItem19"
-        Me.ToolStripMenuItem19.Size = New System.Drawing.Size(244, 26)
-        Me.ToolStripMenuItem19.Text = "Find Previous Match (P)"
+        Me.tsmFindPrev.Name = "tsmFindPrev"
+        Me.tsmFindPrev.Size = New System.Drawing.Size(244, 26)
+        Me.tsmFindPrev.Text = "Find Previous Match (P)"
         '
-        'ToolStripMenuItem20
+        'tsmGotoPage
         '
-        Me.ToolStripMenuItem20.Name = "ToolStripMenuItem20"
-        Me.ToolStripMenuItem20.Size = New System.Drawing.Size(244, 26)
-        Me.ToolStripMenuItem20.Text = "Goto Page..."
+        Me.tsmGotoPage.Name = "tsmGotoPage"
+        Me.tsmGotoPage.Size = New System.Drawing.Size(244, 26)
+        Me.tsmGotoPage.Text = "Goto Page..."
         '
         'ToolStripSeparator4
         '
@@ -396,36 +396,36 @@ Partial Class frmMain
         Me.ToolStripSeparator6.Name = "ToolStripSeparator6"
         Me.ToolStripSeparator6.Size = New System.Drawing.Size(298, 6)
         '
-        'ToolStripMenuItem29
+        'tsmLanguage
         '
-        Me.ToolStripMenuItem29.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ToolStripMenuItem30, Me.ToolStripMenuItem31})
-        Me.ToolStripMenuItem29.Enabled = False
-        Me.ToolStripMenuItem29.Name = "ToolStripMenuItem29"
-        Me.ToolStripMenuItem29.Size = New System.Drawing.Size(301, 26)
-        Me.ToolStripMenuItem29.Text = "Language"
+        Me.tsmLanguage.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.tsmEnglish, Me.tsmSpanish})
+        Me.tsmLanguage.Enabled = False
+        Me.tsmLanguage.Name = "tsmLanguage"
+        Me.tsmLanguage.Size = New System.Drawing.Size(301, 26)
+        Me.tsmLanguage.Text = "Language"
         '
-        'ToolStripMenuItem30
+        'tsmEnglish
         '
-        Me.ToolStripMenuItem30.Name = "ToolStripMenuItem30"
-        Me.ToolStripMenuItem30.Size = New System.Drawing.Size(134, 26)
-        Me.ToolStripMenuItem30.Text = "English"
+        Me.tsmEnglish.Name = "tsmEnglish"
+        Me.tsmEnglish.Size = New System.Drawing.Size(134, 26)
+        Me.tsmEnglish.Text = "English"
         '
-        'ToolStripMenuItem31
+        'tsmSpanish
         '
-        Me.ToolStripMenuItem31.Name = "ToolStripMenuItem31"
-        Me.ToolStripMenuItem31.Size = New System.Drawing.Size(134, 26)
-        Me.ToolStripMenuItem31.Text = "Español"
+        Me.tsmSpanish.Name = "tsmSpanish"
+        Me.tsmSpanish.Size = New System.Drawing.Size(134, 26)
+        Me.tsmSpanish.Text = "Español"
         '
         'ToolStripSeparator7
         '
         Me.ToolStripSeparator7.Name = "ToolStripSeparator7"
         Me.ToolStripSeparator7.Size = New System.Drawing.Size(298, 6)
         '
-        'ToolStripMenuItem33
+        'tsmMyBooks
         '
-        Me.ToolStripMenuItem33.Name = "ToolStripMenuItem33"
-        Me.ToolStripMenuItem33.Size = New System.Drawing.Size(301, 26)
-        Me.ToolStripMenuItem33.Text = "My Books"
+        Me.tsmMyBooks.Name = "tsmMyBooks"
+        Me.tsmMyBooks.Size = New System.Drawing.Size(301, 26)
+        Me.tsmMyBooks.Text = "My Books"
         '
         'tsmGut
         '

@@ -91,7 +91,7 @@ Partial Friend Class frmMain
         End If
     End Sub
 
-    Sub mnuMyBooks_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem33.Click
+    Sub mnuMyBooks_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tsmMyBooks.Click
 
         ' The form is created once and reused for later openings.
         If MyBooks Is Nothing Then
@@ -240,7 +240,7 @@ Partial Friend Class frmMain
 
     End Sub
 
-    Sub mnuGetSearchTerm_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem17.Click
+    Sub mnuGetSearchTerm_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tsmEnterSearchTerm.Click
 
         GetSearchTerm()
 

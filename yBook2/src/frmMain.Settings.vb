@@ -343,11 +343,11 @@ eh:
   Resume Next
 End Sub
 
-Public Sub mnuFindNext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem18.Click
+Public Sub mnuFindNext_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tsmFindNext.Click
   FindNext()
 End Sub
 
-Public Sub mnuFindPrevious_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ToolStripMenuItem19.Click
+Public Sub mnuFindPrevious_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tsmFindPrev.Click
   FindPrev()
 End Sub
 

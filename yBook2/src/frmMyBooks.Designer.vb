@@ -32,7 +32,7 @@ Partial Class frmMyBooks
 	Public WithEvents txtPreview As System.Windows.Forms.RichTextBox
 	Public WithEvents cmdRemoveText As System.Windows.Forms.Button
 	Public WithEvents txtToRemove As System.Windows.Forms.TextBox
-	Public WithEvents _ListFiles_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
+	Public WithEvents colFile As System.Windows.Forms.ColumnHeader
 	Public WithEvents ListFiles As System.Windows.Forms.ListView
 	Public WithEvents cmdMoveHere As System.Windows.Forms.Button
 	Public WithEvents cmdRenameToSuggested As System.Windows.Forms.Button
@@ -41,7 +41,7 @@ Partial Class frmMyBooks
 	Public WithEvents cmdNextBit As System.Windows.Forms.Button
 	Public WithEvents cmdSetAll As System.Windows.Forms.Button
 	Public WithEvents chkStick As System.Windows.Forms.CheckBox
-	Public WithEvents Command1 As System.Windows.Forms.Button
+	Public WithEvents cmdRemoveComma As System.Windows.Forms.Button
 	Public WithEvents cmdToggleComma As System.Windows.Forms.Button
 	Public WithEvents cmdReverseName As System.Windows.Forms.Button
 	Public WithEvents cmdSwapAuthor As System.Windows.Forms.Button
@@ -50,18 +50,18 @@ Partial Class frmMyBooks
 	Public WithEvents txtTitle As System.Windows.Forms.TextBox
 	Public WithEvents txtExt As System.Windows.Forms.TextBox
 	Public WithEvents lblNewFilename As System.Windows.Forms.Label
-	Public WithEvents Frame1 As System.Windows.Forms.GroupBox
+	Public WithEvents fraRename As System.Windows.Forms.GroupBox
 	Public WithEvents cmdExit As System.Windows.Forms.Button
-	Public WithEvents _ListView1_ColumnHeader_1 As System.Windows.Forms.ColumnHeader
-	Public WithEvents _ListView1_ColumnHeader_2 As System.Windows.Forms.ColumnHeader
-	Public WithEvents ListView1 As System.Windows.Forms.ListView
+	Public WithEvents colZipFile As System.Windows.Forms.ColumnHeader
+	Public WithEvents colZipSize As System.Windows.Forms.ColumnHeader
+	Public WithEvents ListZipContents As System.Windows.Forms.ListView
 	Public WithEvents cmdScan As System.Windows.Forms.Button
 	Public WithEvents cmdRead As System.Windows.Forms.Button
 	Public WithEvents txtBookPath As System.Windows.Forms.TextBox
-	Public WithEvents TreeView1 As System.Windows.Forms.TreeView
-	Public WithEvents _lblAltFilename_1 As System.Windows.Forms.Label
-	Public WithEvents _lblAltFilename_0 As System.Windows.Forms.Label
-	Public WithEvents Image1 As System.Windows.Forms.PictureBox
+	Public WithEvents TreeFolders As System.Windows.Forms.TreeView
+	Public WithEvents lblAltFilename1 As System.Windows.Forms.Label
+	Public WithEvents lblAltFilename0 As System.Windows.Forms.Label
+	Public WithEvents imgPreview As System.Windows.Forms.PictureBox
 	'NOTE: The following procedure is required by the Windows Form Designer
 	'It can be modified using the Windows Form Designer.
 	'Do not modify it using the code editor.
@@ -74,7 +74,7 @@ Partial Class frmMyBooks
 		Me.cmdRemoveText = New System.Windows.Forms.Button
 		Me.cmdNextBit = New System.Windows.Forms.Button
 		Me.cmdSetAll = New System.Windows.Forms.Button
-		Me.Command1 = New System.Windows.Forms.Button
+		Me.cmdRemoveComma = New System.Windows.Forms.Button
 		Me.cmdToggleComma = New System.Windows.Forms.Button
 		Me.cmdReverseName = New System.Windows.Forms.Button
 		Me.MainMenu1 = New System.Windows.Forms.MenuStrip
@@ -89,10 +89,10 @@ Partial Class frmMyBooks
 		Me.txtPreview = New System.Windows.Forms.RichTextBox
 		Me.txtToRemove = New System.Windows.Forms.TextBox
 		Me.ListFiles = New System.Windows.Forms.ListView
-		Me._ListFiles_ColumnHeader_1 = New System.Windows.Forms.ColumnHeader
+		Me.colFile = New System.Windows.Forms.ColumnHeader
 		Me.cmdMoveHere = New System.Windows.Forms.Button
 		Me.cmdRenameToSuggested = New System.Windows.Forms.Button
-		Me.Frame1 = New System.Windows.Forms.GroupBox
+		Me.fraRename = New System.Windows.Forms.GroupBox
 		Me.cmdDelUpToDash = New System.Windows.Forms.Button
 		Me.cmdSelIsAuthor = New System.Windows.Forms.Button
 		Me.chkStick = New System.Windows.Forms.CheckBox
@@ -103,19 +103,19 @@ Partial Class frmMyBooks
 		Me.txtExt = New System.Windows.Forms.TextBox
 		Me.lblNewFilename = New System.Windows.Forms.Label
 		Me.cmdExit = New System.Windows.Forms.Button
-		Me.ListView1 = New System.Windows.Forms.ListView
-		Me._ListView1_ColumnHeader_1 = New System.Windows.Forms.ColumnHeader
-		Me._ListView1_ColumnHeader_2 = New System.Windows.Forms.ColumnHeader
+		Me.ListZipContents = New System.Windows.Forms.ListView
+		Me.colZipFile = New System.Windows.Forms.ColumnHeader
+		Me.colZipSize = New System.Windows.Forms.ColumnHeader
 		Me.cmdScan = New System.Windows.Forms.Button
 		Me.cmdRead = New System.Windows.Forms.Button
 		Me.txtBookPath = New System.Windows.Forms.TextBox
-		Me.TreeView1 = New System.Windows.Forms.TreeView
-		Me._lblAltFilename_1 = New System.Windows.Forms.Label
-		Me._lblAltFilename_0 = New System.Windows.Forms.Label
-		Me.Image1 = New System.Windows.Forms.PictureBox
+		Me.TreeFolders = New System.Windows.Forms.TreeView
+		Me.lblAltFilename1 = New System.Windows.Forms.Label
+		Me.lblAltFilename0 = New System.Windows.Forms.Label
+		Me.imgPreview = New System.Windows.Forms.PictureBox
 		Me.MainMenu1.SuspendLayout()
-		Me.Frame1.SuspendLayout()
-		CType(Me.Image1, System.ComponentModel.ISupportInitialize).BeginInit()
+		Me.fraRename.SuspendLayout()
+		CType(Me.imgPreview, System.ComponentModel.ISupportInitialize).BeginInit()
 		Me.SuspendLayout()
 		Me.cmdIsTitle.BackColor = System.Drawing.SystemColors.Control
 		Me.cmdIsTitle.Cursor = System.Windows.Forms.Cursors.Default
@@ -184,19 +184,19 @@ Partial Class frmMyBooks
 		Me.cmdSetAll.Text = "Set On All"
 		Me.ToolTip1.SetToolTip(Me.cmdSetAll, "Changes the author name on all selected files.")
 		Me.cmdSetAll.UseVisualStyleBackColor = False
-		Me.Command1.BackColor = System.Drawing.SystemColors.Control
-		Me.Command1.Cursor = System.Windows.Forms.Cursors.Default
-		Me.Command1.FlatStyle = System.Windows.Forms.FlatStyle.System
-		Me.Command1.ForeColor = System.Drawing.SystemColors.ControlText
-		Me.Command1.Location = New System.Drawing.Point(12, 16)
-		Me.Command1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
-		Me.Command1.Name = "Command1"
-		Me.Command1.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.Command1.Size = New System.Drawing.Size(23, 24)
-		Me.Command1.TabIndex = 15
-		Me.Command1.Text = "' '"
-		Me.ToolTip1.SetToolTip(Me.Command1, "Reverse Author Name")
-		Me.Command1.UseVisualStyleBackColor = False
+		Me.cmdRemoveComma.BackColor = System.Drawing.SystemColors.Control
+		Me.cmdRemoveComma.Cursor = System.Windows.Forms.Cursors.Default
+		Me.cmdRemoveComma.FlatStyle = System.Windows.Forms.FlatStyle.System
+		Me.cmdRemoveComma.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.cmdRemoveComma.Location = New System.Drawing.Point(12, 16)
+		Me.cmdRemoveComma.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+		Me.cmdRemoveComma.Name = "cmdRemoveComma"
+		Me.cmdRemoveComma.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.cmdRemoveComma.Size = New System.Drawing.Size(23, 24)
+		Me.cmdRemoveComma.TabIndex = 15
+		Me.cmdRemoveComma.Text = "' '"
+		Me.ToolTip1.SetToolTip(Me.cmdRemoveComma, "Reverse Author Name")
+		Me.cmdRemoveComma.UseVisualStyleBackColor = False
 		Me.cmdToggleComma.BackColor = System.Drawing.SystemColors.Control
 		Me.cmdToggleComma.Cursor = System.Windows.Forms.Cursors.Default
 		Me.cmdToggleComma.FlatStyle = System.Windows.Forms.FlatStyle.System
@@ -287,7 +287,7 @@ Partial Class frmMyBooks
 		Me.txtToRemove.TabIndex = 26
 		Me.txtToRemove.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
 		Me.ListFiles.BackColor = System.Drawing.SystemColors.Window
-		Me.ListFiles.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me._ListFiles_ColumnHeader_1})
+		Me.ListFiles.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colFile})
 		Me.ListFiles.ForeColor = System.Drawing.SystemColors.WindowText
 		Me.ListFiles.FullRowSelect = True
 		Me.ListFiles.HideSelection = False
@@ -299,7 +299,7 @@ Partial Class frmMyBooks
 		Me.ListFiles.TabIndex = 25
 		Me.ListFiles.UseCompatibleStateImageBehavior = False
 		Me.ListFiles.View = System.Windows.Forms.View.Details
-		Me._ListFiles_ColumnHeader_1.Width = 170
+		Me.colFile.Width = 170
 		Me.cmdMoveHere.BackColor = System.Drawing.SystemColors.Control
 		Me.cmdMoveHere.Cursor = System.Windows.Forms.Cursors.Default
 		Me.cmdMoveHere.FlatStyle = System.Windows.Forms.FlatStyle.System
@@ -324,30 +324,30 @@ Partial Class frmMyBooks
 		Me.cmdRenameToSuggested.TabIndex = 18
 		Me.cmdRenameToSuggested.Text = "Rename To"
 		Me.cmdRenameToSuggested.UseVisualStyleBackColor = False
-		Me.Frame1.BackColor = System.Drawing.SystemColors.Control
-		Me.Frame1.Controls.Add(Me.cmdDelUpToDash)
-		Me.Frame1.Controls.Add(Me.cmdSelIsAuthor)
-		Me.Frame1.Controls.Add(Me.cmdNextBit)
-		Me.Frame1.Controls.Add(Me.cmdSetAll)
-		Me.Frame1.Controls.Add(Me.chkStick)
-		Me.Frame1.Controls.Add(Me.Command1)
-		Me.Frame1.Controls.Add(Me.cmdToggleComma)
-		Me.Frame1.Controls.Add(Me.cmdReverseName)
-		Me.Frame1.Controls.Add(Me.cmdSwapAuthor)
-		Me.Frame1.Controls.Add(Me.cmdRename)
-		Me.Frame1.Controls.Add(Me.txtAuthor)
-		Me.Frame1.Controls.Add(Me.txtTitle)
-		Me.Frame1.Controls.Add(Me.txtExt)
-		Me.Frame1.Controls.Add(Me.lblNewFilename)
-		Me.Frame1.ForeColor = System.Drawing.SystemColors.ControlText
-		Me.Frame1.Location = New System.Drawing.Point(8, 317)
-		Me.Frame1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
-		Me.Frame1.Name = "Frame1"
-		Me.Frame1.Padding = New System.Windows.Forms.Padding(0)
-		Me.Frame1.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me.Frame1.Size = New System.Drawing.Size(633, 107)
-		Me.Frame1.TabIndex = 6
-		Me.Frame1.TabStop = False
+		Me.fraRename.BackColor = System.Drawing.SystemColors.Control
+		Me.fraRename.Controls.Add(Me.cmdDelUpToDash)
+		Me.fraRename.Controls.Add(Me.cmdSelIsAuthor)
+		Me.fraRename.Controls.Add(Me.cmdNextBit)
+		Me.fraRename.Controls.Add(Me.cmdSetAll)
+		Me.fraRename.Controls.Add(Me.chkStick)
+		Me.fraRename.Controls.Add(Me.cmdRemoveComma)
+		Me.fraRename.Controls.Add(Me.cmdToggleComma)
+		Me.fraRename.Controls.Add(Me.cmdReverseName)
+		Me.fraRename.Controls.Add(Me.cmdSwapAuthor)
+		Me.fraRename.Controls.Add(Me.cmdRename)
+		Me.fraRename.Controls.Add(Me.txtAuthor)
+		Me.fraRename.Controls.Add(Me.txtTitle)
+		Me.fraRename.Controls.Add(Me.txtExt)
+		Me.fraRename.Controls.Add(Me.lblNewFilename)
+		Me.fraRename.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.fraRename.Location = New System.Drawing.Point(8, 317)
+		Me.fraRename.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+		Me.fraRename.Name = "fraRename"
+		Me.fraRename.Padding = New System.Windows.Forms.Padding(0)
+		Me.fraRename.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.fraRename.Size = New System.Drawing.Size(633, 107)
+		Me.fraRename.TabIndex = 6
+		Me.fraRename.TabStop = False
 		Me.cmdDelUpToDash.BackColor = System.Drawing.SystemColors.Control
 		Me.cmdDelUpToDash.Cursor = System.Windows.Forms.Cursors.Default
 		Me.cmdDelUpToDash.FlatStyle = System.Windows.Forms.FlatStyle.System
@@ -466,23 +466,23 @@ Partial Class frmMyBooks
 		Me.cmdExit.TabIndex = 5
 		Me.cmdExit.Text = "Exit"
 		Me.cmdExit.UseVisualStyleBackColor = False
-		Me.ListView1.BackColor = System.Drawing.SystemColors.Window
-		Me.ListView1.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me._ListView1_ColumnHeader_1, Me._ListView1_ColumnHeader_2})
-		Me.ListView1.ForeColor = System.Drawing.SystemColors.WindowText
-		Me.ListView1.FullRowSelect = True
-		Me.ListView1.HideSelection = False
-		Me.ListView1.Location = New System.Drawing.Point(8, 429)
-		Me.ListView1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
-		Me.ListView1.Name = "ListView1"
-		Me.ListView1.Size = New System.Drawing.Size(451, 129)
-		Me.ListView1.TabIndex = 4
-		Me.ListView1.UseCompatibleStateImageBehavior = False
-		Me.ListView1.View = System.Windows.Forms.View.Details
-		Me.ListView1.Visible = False
-		Me._ListView1_ColumnHeader_1.Text = "File"
-		Me._ListView1_ColumnHeader_1.Width = 530
-		Me._ListView1_ColumnHeader_2.Text = "Size"
-		Me._ListView1_ColumnHeader_2.Width = 142
+		Me.ListZipContents.BackColor = System.Drawing.SystemColors.Window
+		Me.ListZipContents.Columns.AddRange(New System.Windows.Forms.ColumnHeader() {Me.colZipFile, Me.colZipSize})
+		Me.ListZipContents.ForeColor = System.Drawing.SystemColors.WindowText
+		Me.ListZipContents.FullRowSelect = True
+		Me.ListZipContents.HideSelection = False
+		Me.ListZipContents.Location = New System.Drawing.Point(8, 429)
+		Me.ListZipContents.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+		Me.ListZipContents.Name = "ListZipContents"
+		Me.ListZipContents.Size = New System.Drawing.Size(451, 129)
+		Me.ListZipContents.TabIndex = 4
+		Me.ListZipContents.UseCompatibleStateImageBehavior = False
+		Me.ListZipContents.View = System.Windows.Forms.View.Details
+		Me.ListZipContents.Visible = False
+		Me.colZipFile.Text = "File"
+		Me.colZipFile.Width = 530
+		Me.colZipSize.Text = "Size"
+		Me.colZipSize.Width = 142
 		Me.cmdScan.BackColor = System.Drawing.SystemColors.Control
 		Me.cmdScan.Cursor = System.Windows.Forms.Cursors.Default
 		Me.cmdScan.FlatStyle = System.Windows.Forms.FlatStyle.System
@@ -518,41 +518,41 @@ Partial Class frmMyBooks
 		Me.txtBookPath.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.txtBookPath.Size = New System.Drawing.Size(187, 25)
 		Me.txtBookPath.TabIndex = 1
-		Me.TreeView1.BorderStyle = System.Windows.Forms.BorderStyle.None
-		Me.TreeView1.HideSelection = False
-		Me.TreeView1.Indent = 6
-		Me.TreeView1.Location = New System.Drawing.Point(8, 60)
-		Me.TreeView1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
-		Me.TreeView1.Name = "TreeView1"
-		Me.TreeView1.Size = New System.Drawing.Size(191, 188)
-		Me.TreeView1.Sorted = True
-		Me.TreeView1.TabIndex = 0
-		Me._lblAltFilename_1.BackColor = System.Drawing.SystemColors.Control
-		Me._lblAltFilename_1.Cursor = System.Windows.Forms.Cursors.Default
-		Me._lblAltFilename_1.ForeColor = System.Drawing.SystemColors.ControlText
-		Me._lblAltFilename_1.Location = New System.Drawing.Point(101, 284)
-		Me._lblAltFilename_1.Name = "_lblAltFilename_1"
-		Me._lblAltFilename_1.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me._lblAltFilename_1.Size = New System.Drawing.Size(541, 24)
-		Me._lblAltFilename_1.TabIndex = 17
-		Me._lblAltFilename_1.UseMnemonic = False
-		Me._lblAltFilename_0.BackColor = System.Drawing.SystemColors.Control
-		Me._lblAltFilename_0.Cursor = System.Windows.Forms.Cursors.Default
-		Me._lblAltFilename_0.ForeColor = System.Drawing.SystemColors.ControlText
-		Me._lblAltFilename_0.Location = New System.Drawing.Point(101, 255)
-		Me._lblAltFilename_0.Name = "_lblAltFilename_0"
-		Me._lblAltFilename_0.RightToLeft = System.Windows.Forms.RightToLeft.No
-		Me._lblAltFilename_0.Size = New System.Drawing.Size(541, 24)
-		Me._lblAltFilename_0.TabIndex = 16
-		Me._lblAltFilename_0.UseMnemonic = False
-		Me.Image1.Cursor = System.Windows.Forms.Cursors.Default
-		Me.Image1.Location = New System.Drawing.Point(463, 429)
-		Me.Image1.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
-		Me.Image1.Name = "Image1"
-		Me.Image1.Size = New System.Drawing.Size(91, 130)
-		Me.Image1.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
-		Me.Image1.TabIndex = 32
-		Me.Image1.TabStop = False
+		Me.TreeFolders.BorderStyle = System.Windows.Forms.BorderStyle.None
+		Me.TreeFolders.HideSelection = False
+		Me.TreeFolders.Indent = 6
+		Me.TreeFolders.Location = New System.Drawing.Point(8, 60)
+		Me.TreeFolders.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+		Me.TreeFolders.Name = "TreeFolders"
+		Me.TreeFolders.Size = New System.Drawing.Size(191, 188)
+		Me.TreeFolders.Sorted = True
+		Me.TreeFolders.TabIndex = 0
+		Me.lblAltFilename1.BackColor = System.Drawing.SystemColors.Control
+		Me.lblAltFilename1.Cursor = System.Windows.Forms.Cursors.Default
+		Me.lblAltFilename1.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.lblAltFilename1.Location = New System.Drawing.Point(101, 284)
+		Me.lblAltFilename1.Name = "lblAltFilename1"
+		Me.lblAltFilename1.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.lblAltFilename1.Size = New System.Drawing.Size(541, 24)
+		Me.lblAltFilename1.TabIndex = 17
+		Me.lblAltFilename1.UseMnemonic = False
+		Me.lblAltFilename0.BackColor = System.Drawing.SystemColors.Control
+		Me.lblAltFilename0.Cursor = System.Windows.Forms.Cursors.Default
+		Me.lblAltFilename0.ForeColor = System.Drawing.SystemColors.ControlText
+		Me.lblAltFilename0.Location = New System.Drawing.Point(101, 255)
+		Me.lblAltFilename0.Name = "lblAltFilename0"
+		Me.lblAltFilename0.RightToLeft = System.Windows.Forms.RightToLeft.No
+		Me.lblAltFilename0.Size = New System.Drawing.Size(541, 24)
+		Me.lblAltFilename0.TabIndex = 16
+		Me.lblAltFilename0.UseMnemonic = False
+		Me.imgPreview.Cursor = System.Windows.Forms.Cursors.Default
+		Me.imgPreview.Location = New System.Drawing.Point(463, 429)
+		Me.imgPreview.Margin = New System.Windows.Forms.Padding(3, 4, 3, 4)
+		Me.imgPreview.Name = "imgPreview"
+		Me.imgPreview.Size = New System.Drawing.Size(91, 130)
+		Me.imgPreview.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
+		Me.imgPreview.TabIndex = 32
+		Me.imgPreview.TabStop = False
 		Me.AutoScaleDimensions = New System.Drawing.SizeF(7.0!, 17.0!)
 		Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
 		Me.BackColor = System.Drawing.SystemColors.Control
@@ -566,16 +566,16 @@ Partial Class frmMyBooks
 		Me.Controls.Add(Me.ListFiles)
 		Me.Controls.Add(Me.cmdMoveHere)
 		Me.Controls.Add(Me.cmdRenameToSuggested)
-		Me.Controls.Add(Me.Frame1)
+		Me.Controls.Add(Me.fraRename)
 		Me.Controls.Add(Me.cmdExit)
-		Me.Controls.Add(Me.ListView1)
+		Me.Controls.Add(Me.ListZipContents)
 		Me.Controls.Add(Me.cmdScan)
 		Me.Controls.Add(Me.cmdRead)
 		Me.Controls.Add(Me.txtBookPath)
-		Me.Controls.Add(Me.TreeView1)
-		Me.Controls.Add(Me._lblAltFilename_1)
-		Me.Controls.Add(Me._lblAltFilename_0)
-		Me.Controls.Add(Me.Image1)
+		Me.Controls.Add(Me.TreeFolders)
+		Me.Controls.Add(Me.lblAltFilename1)
+		Me.Controls.Add(Me.lblAltFilename0)
+		Me.Controls.Add(Me.imgPreview)
 		Me.Controls.Add(Me.MainMenu1)
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		Me.Font = New System.Drawing.Font("Segoe UI", 10.0!)
@@ -591,9 +591,9 @@ Partial Class frmMyBooks
 		Me.Text = "My Books"
 		Me.MainMenu1.ResumeLayout(False)
 		Me.MainMenu1.PerformLayout()
-		Me.Frame1.ResumeLayout(False)
-		Me.Frame1.PerformLayout()
-		CType(Me.Image1, System.ComponentModel.ISupportInitialize).EndInit()
+		Me.fraRename.ResumeLayout(False)
+		Me.fraRename.PerformLayout()
+		CType(Me.imgPreview, System.ComponentModel.ISupportInitialize).EndInit()
 		Me.ResumeLayout(False)
 		Me.PerformLayout()
 

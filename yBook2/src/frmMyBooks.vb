@@ -220,7 +220,7 @@ Errsub:
 		End If
 	End Sub
 	
-	Private Sub Command1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Command1.Click
+	Private Sub cmdRemoveComma_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRemoveComma.Click
 		txtAuthor.Text = Replace(txtAuthor.Text, ",", "")
 		lblNewFilename.Text = BuildRenamedFile(ListFiles.FocusedItem.Tag)
 	End Sub
@@ -302,14 +302,14 @@ Errsub:
 
     End Sub
 
-    Private Sub ListFiles_ItemClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles ListFiles.ItemSelectionChanged
+    Private Sub ListFiles_ItemSelectionChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles ListFiles.ItemSelectionChanged
         ' A short delay means a quick run of clicks previews only the item focused when the timer
         ' fires.
         Me.TimerDisplayClicked.Interval = 250
         Me.TimerDisplayClicked.Enabled = True
     End Sub
 
-    Private Sub ListView1_ItemClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles ListView1.ItemSelectionChanged
+    Private Sub ListZipContents_ItemSelectionChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.ListViewItemSelectionChangedEventArgs) Handles ListZipContents.ItemSelectionChanged
         Dim Item As System.Windows.Forms.ListViewItem = eventArgs.Item
         ' This matches the extension text anywhere in the entry name.
         If cText.StringContains(Item.Text, ".jpg") Or cText.StringContains(Item.Text, ".gif") Then
@@ -324,10 +324,10 @@ Errsub:
         If Not IsInsideFolder(mTempPath, Item.Text) Then Exit Sub
         Dim mUnZip As New LibLorbeto.clsUnZip(Item.Tag)
         ' The image shown is let go first, so its file can be unpacked again.
-        If Me.Image1.Image IsNot Nothing Then Me.Image1.Image.Dispose()
-        Me.Image1.Image = Nothing
+        If Me.imgPreview.Image IsNot Nothing Then Me.imgPreview.Image.Dispose()
+        Me.imgPreview.Image = Nothing
         If mUnZip.UnPack(Item.Text, mTempPath) Then
-            Me.Image1.Image = Image.FromFile(mTempPath & "\" & Item.Text)
+            Me.imgPreview.Image = Image.FromFile(mTempPath & "\" & Item.Text)
         End If
 
     End Sub
@@ -351,11 +351,11 @@ Errsub:
         DisplayClicked(ListFiles.FocusedItem.Tag)
     End Sub
 
-    Private Sub TreeView1_NodeClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeView1.NodeMouseClick
+    Private Sub TreeFolders_NodeMouseClick(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.TreeNodeMouseClickEventArgs) Handles TreeFolders.NodeMouseClick
         Dim Node As System.Windows.Forms.TreeNode = eventArgs.Node
 
         ' Under Mono the clicked node is not yet the selected one when this event comes.
-        TreeView1.SelectedNode = Node
+        TreeFolders.SelectedNode = Node
         ' A folder names its author; with Sticky checked, the author stays the same across folder
         ' clicks.
         If Node.Tag <> "*UNSORTED*" And chkStick.CheckState <> System.Windows.Forms.CheckState.Checked Then
@@ -438,15 +438,15 @@ Errsub:
 
 		cSubs.BusyMouse()
 
-		TreeView1.Nodes.Clear()
-		ListView1.Items.Clear()
+		TreeFolders.Nodes.Clear()
+		ListZipContents.Items.Clear()
 
-		TreeView1.Sorted = True
+		TreeFolders.Sorted = True
 
 		cFile.FillFoldersRecursed(txtBookPath.Text, , mFilenames)
 
         ' The key and tag "*UNSORTED*" make DisplayClickedFolder list the root book path itself.
-        mNode = TreeView1.Nodes.Add("*UNSORTED*", "Unsorted Books")
+        mNode = TreeFolders.Nodes.Add("*UNSORTED*", "Unsorted Books")
         mNode.Tag = "*UNSORTED*"
 
         For iLoop = 1 To mFilenames.Count
@@ -456,19 +456,19 @@ Errsub:
             iTop = UBound(a)
             If iTop > 1 Then
                 mParent = a(iTop - 2)
-                iCur = TreeView1.Nodes.Item(mParent).Index
-                mNode = TreeView1.Nodes.Insert(iCur, a(iTop - 1), a(iTop - 1))
+                iCur = TreeFolders.Nodes.Item(mParent).Index
+                mNode = TreeFolders.Nodes.Insert(iCur, a(iTop - 1), a(iTop - 1))
             Else
-                mNode = TreeView1.Nodes.Insert(1, a(iTop - 1), a(iTop - 1))
+                mNode = TreeFolders.Nodes.Insert(1, a(iTop - 1), a(iTop - 1))
             End If
             ' The tag holds the full folder path used by DisplayClickedFolder.
             mNode.Tag = (cFile.AddSlashIfMissing(txtBookPath.Text) & mFilenames(iLoop))
         Next iLoop
 
         mFilenames.Clear()
-		If TreeView1.Nodes.Count > 0 Then
-			TreeView1.SelectedNode = Nothing
-			TreeView1.SelectedNode = TreeView1.Nodes(0)
+		If TreeFolders.Nodes.Count > 0 Then
+			TreeFolders.SelectedNode = Nothing
+			TreeFolders.SelectedNode = TreeFolders.Nodes(0)
 		End If
 		cSubs.NormalMouse()
 
@@ -487,9 +487,9 @@ Errsub:
 
         On Error Resume Next
 
-        ListView1.Items.Clear()
-        If Image1.Image IsNot Nothing Then Image1.Image.Dispose()
-        Image1.Image = Nothing
+        ListZipContents.Items.Clear()
+        If imgPreview.Image IsNot Nothing Then imgPreview.Image.Dispose()
+        imgPreview.Image = Nothing
 
         ' Archives show their entry list instead of a text preview. Only the first .jpg or .gif
         ' entry is shown as an image.
@@ -499,9 +499,9 @@ Errsub:
             Me.txtPreview.Visible = False
             Me.cmdIsAuthor.Visible = False
             Me.cmdIsTitle.Visible = False
-            Me.ListView1.Visible = True
+            Me.ListZipContents.Visible = True
             For iLoop = 1 To mUnZip.ZipTotalFiles
-                mNode = ListView1.Items.Add(cText.cTrim(mUnZip.FileNamesWithForwardSlashes(iLoop)))
+                mNode = ListZipContents.Items.Add(cText.cTrim(mUnZip.FileNamesWithForwardSlashes(iLoop)))
                 ' DisplayImage opens the archive named in the tag.
                 mNode.Tag = cFile.ConvertSlashes(Filename)
                 If Not mImageShown Then
@@ -515,7 +515,7 @@ Errsub:
         ElseIf LCase(cFile.ExtOnly(Filename)) = "rar" Or _
             LCase(cFile.ExtOnly(Filename)) = "ybrar" Then
         Else
-            Me.ListView1.Visible = False
+            Me.ListZipContents.Visible = False
             Me.txtPreview.Visible = True
             Me.cmdIsAuthor.Visible = True
             Me.cmdIsTitle.Visible = True
@@ -553,12 +553,12 @@ Errsub:
 
         Dim mFolder As String
 
-        If TreeView1.SelectedNode Is Nothing Then Exit Sub
+        If TreeFolders.SelectedNode Is Nothing Then Exit Sub
 
-        If TreeView1.SelectedNode.Tag = "*UNSORTED*" Then
+        If TreeFolders.SelectedNode.Tag = "*UNSORTED*" Then
             mFolder = cFile.AddSlashIfMissing(txtBookPath.Text)
         Else
-            mFolder = TreeView1.SelectedNode.Tag
+            mFolder = TreeFolders.SelectedNode.Tag
         End If
 
         Dim mFiles As New clsCollection(Of String)
