@@ -20,7 +20,7 @@ Public Class clsShowStatus
   End Sub
 
   Public Sub DisplayStatus(Optional Desctext As String = "")
-    On Error GoTo L0
+    On Error GoTo ErrHandler
 
     If fStatus Is Nothing Then fStatus = New frmStatus
     If Desctext <> "" Then fStatus.lblDesc.Text = Desctext
@@ -35,7 +35,7 @@ Public Class clsShowStatus
     Application.DoEvents()
 
     Exit Sub
-L0:
+ErrHandler:
     ' Error number 401 exits quietly. Any other error is logged and execution resumes at the next
     ' statement.
     If Err.Number = 401 Then Exit Sub

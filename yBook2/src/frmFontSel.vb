@@ -32,7 +32,7 @@ Friend Class frmFontSel
 	
 	
 	Public Function PickFont(ByVal CurrentFont As Font) As String
-		On Error GoTo L0
+		On Error GoTo ErrHandler
 		SelectedFont = CurrentFont.Name
 		' SizeInPoints is rounded to an Integer, so 10.5 becomes 10 and 11.5 becomes 12.
 		CurrentFontSize = CurrentFont.SizeInPoints
@@ -44,7 +44,7 @@ Friend Class frmFontSel
 		Me.ShowDialog()
 		PickFont = SelectedFont
 		Exit Function
-		L0: cLog.AddAction(Err.Description, System.Reflection.MethodBase.GetCurrentMethod)
+		ErrHandler: cLog.AddAction(Err.Description, System.Reflection.MethodBase.GetCurrentMethod)
 		Resume Next
 	End Function
 	
@@ -53,7 +53,7 @@ Friend Class frmFontSel
 	End Sub
 	
 	Private Sub frmFontSel_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Load
-		On Error GoTo L0
+		On Error GoTo ErrHandler
 
 		Me.Icon = frmMain.Icon
 		cLang.TranslateForm(Me)
@@ -65,7 +65,7 @@ Friend Class frmFontSel
 			optShowRecommended.Checked = True
 		End If
 		Exit Sub
-		L0: Resume Next
+		ErrHandler: Resume Next
 	End Sub
 	
 	Private Sub FillFontList()
@@ -73,10 +73,10 @@ Friend Class frmFontSel
             cFonts.FillListbox(lstFonts.Items)
         Else
             lstFonts.Items.Clear()
-            For Each row As FontFamily In FontFamily.Families
-                For Each f As String In RecommendedFonts
+            For Each Family As FontFamily In FontFamily.Families
+                For Each Prefix As String In RecommendedFonts
                     ' Names match by prefix, so "Times New" lists "Times New Roman".
-                    If row.Name.StartsWith(f) Then lstFonts.Items.Add(row.Name)
+                    If Family.Name.StartsWith(Prefix) Then lstFonts.Items.Add(Family.Name)
                 Next
             Next
         End If
@@ -95,7 +95,7 @@ Friend Class frmFontSel
     Private Sub optShowAll_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optShowAll.CheckedChanged
         ' This event fires for the button being unchecked too, so only the checked one refills the
         ' list.
-        If CBool(eventSender.Checked) Then
+        If optShowAll.Checked Then
             ShowAllFonts = True
             FillFontList()
         End If
@@ -103,7 +103,7 @@ Friend Class frmFontSel
     End Sub
 
     Private Sub optShowRecommended_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optShowRecommended.CheckedChanged
-        If CBool(eventSender.Checked) Then
+        If optShowRecommended.Checked Then
             ShowAllFonts = False
             FillFontList()
         End If
@@ -111,16 +111,16 @@ Friend Class frmFontSel
     End Sub
 
     Private Sub ShowPreview()
-        Dim r As New clsDrawSample
+        Dim Sample As New clsDrawSample
         Dim f As Font
         If lstFonts.SelectedIndex >= 0 Then
             ' A size of zero is replaced by 10 because Font rejects a zero size.
-            If CurrentFontSize = Nothing Then CurrentFontSize = 10
+            If CurrentFontSize = 0 Then CurrentFontSize = 10
             f = New Font(lstFonts.Text, CurrentFontSize)
-            r.DrawSample(PicPreview, f, SystemColors.WindowText, SystemColors.Window, lstFonts.Text)
+            Sample.DrawSample(PicPreview, f, SystemColors.WindowText, SystemColors.Window, lstFonts.Text)
         Else
             f = New Font(Me.Font.FontFamily, Me.Font.Size)
-            r.DrawSample(PicPreview, f, SystemColors.WindowText, SystemColors.Window, cLang.GetTranslation("No font selected"))
+            Sample.DrawSample(PicPreview, f, SystemColors.WindowText, SystemColors.Window, cLang.GetTranslation("No font selected"))
         End If
         f.Dispose()
     End Sub

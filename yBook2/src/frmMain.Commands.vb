@@ -11,7 +11,7 @@ Partial Friend Class frmMain
     Private Sub TurnLeftPageToPrev()
         Dim PageCopy As Bitmap
         Dim OldPage As Bitmap
-        Dim NewPage As Bitmap
+        Dim Frame As Bitmap
         Dim PageW As Integer
         Dim PageH As Integer
         Dim G As Graphics
@@ -20,7 +20,7 @@ Partial Friend Class frmMain
 
         If CurrentPage <= 0 Then Return
 
-        WhichPage = 0 ' left page
+        WhichPage = ePages.Left
         If InstantPageTurn Then
             With Page(WhichPage)
                 ' PlotOnPage may swap in a new bitmap, so the result is assigned back to the
@@ -40,7 +40,7 @@ Partial Friend Class frmMain
         PageCopy = New Bitmap(PageW, PageH)
         PlotOnPage(PageCopy, ePages.Left, CurrentPage - 2)
 
-        sleeptime = 10
+        sleeptime = PageSweepDelay
         ' capture an image of the left page with the text
         OldPage = New Bitmap(PageW, PageH)
         ' Snapshot the current page before the loop, because Page(WhichPage).Image is replaced by
@@ -51,13 +51,13 @@ Partial Friend Class frmMain
         G.Dispose()
 
 
-        NewPage = New Bitmap(PageW, PageH)
+        Frame = New Bitmap(PageW, PageH)
         ' The fold moves from the left edge to the right. Left of w the new page shows, and right
         ' of w the old page is squeezed into PageW - w and shaded. PageTurnW must be positive;
         ' PageW 400 with PageTurnW 20 gives 21 frames.
         For w = 0 To PageW Step PageTurnW
-            ' Each frame repaints all of NewPage, so nothing from the previous frame remains.
-            G = Graphics.FromImage(NewPage)
+            ' Each frame repaints all of Frame, so nothing from the previous frame remains.
+            G = Graphics.FromImage(Frame)
             G.DrawImage(picTexture.BackgroundImage, 0, 0) ' Draw background texture using standard paper colour
             G.DrawImage(PageCopy, 0, 0) ' draw newly opened page seamlessly on top
             G.DrawImage(picTexture.BackgroundImage, w, 0, PageW - w, PageH) ' draw background texture on the uncovered part
@@ -68,7 +68,7 @@ Partial Friend Class frmMain
                 G.DrawLine(PageTurnPen, w, 0, w, PageH)
             End If
             G.Dispose()
-            Page(WhichPage).Image = NewPage
+            Page(WhichPage).Image = Frame
             MakeShadeDarker()
             cDelay.DoEvents()
             cDelay.Sleep(sleeptime)
@@ -79,7 +79,7 @@ Partial Friend Class frmMain
 
         ' now put the new page in place
         Page(WhichPage).Image = PageCopy
-        NewPage.Dispose()
+        Frame.Dispose()
         OldPage.Dispose()
         Shown.Dispose()
     End Sub
@@ -87,7 +87,7 @@ Partial Friend Class frmMain
     Private Sub TurnRightPageToPrev()
         Dim PageCopy As Bitmap
         Dim OldPage As Bitmap
-        Dim NewPage As Bitmap
+        Dim Frame As Bitmap
         Dim PageW As Integer
         Dim PageH As Integer
         Dim G As Graphics
@@ -97,7 +97,7 @@ Partial Friend Class frmMain
         ' The right page can go back only from page 2 or later.
         If CurrentPage <= 1 Then Return
 
-        WhichPage = 1 ' right page
+        WhichPage = ePages.Right
         If InstantPageTurn Then
             With Page(WhichPage)
                 PageCopy = CType(Page(WhichPage).Image, Bitmap)
@@ -116,7 +116,7 @@ Partial Friend Class frmMain
         PageCopy = New Bitmap(PageW, PageH)
         PlotOnPage(PageCopy, ePages.Right, CurrentPage - 1)
 
-        sleeptime = 10
+        sleeptime = PageSweepDelay
         ' capture an image of the right page with the text
         OldPage = New Bitmap(PageW, PageH)
         Dim Shown As Image = Page(WhichPage).Image
@@ -125,11 +125,11 @@ Partial Friend Class frmMain
         G.Dispose()
 
 
-        NewPage = New Bitmap(PageW, PageH)
+        Frame = New Bitmap(PageW, PageH)
         ' Here the new page grows from the left edge. It is squeezed into width w over the old
         ' page, and the fold line is drawn even at w = 0.
         For w = 0 To PageW Step PageTurnW
-            G = Graphics.FromImage(NewPage)
+            G = Graphics.FromImage(Frame)
 
             G.DrawImage(picTexture.BackgroundImage, 0, 0) ' Draw background texture using standard paper colour
             G.DrawImage(OldPage, 0, 0) ' draw the old page on the top of it
@@ -138,7 +138,7 @@ Partial Friend Class frmMain
             G.FillRectangle(PageTurnBrush, New Rectangle(0, 0, w, PageH)) ' a darker shade
             G.DrawLine(PageTurnPen, w, 0, w, PageH)
             G.Dispose()
-            Page(WhichPage).Image = NewPage
+            Page(WhichPage).Image = Frame
             cDelay.DoEvents()
             MakeShadeLighter()
             cDelay.Sleep(sleeptime)
@@ -147,7 +147,7 @@ Partial Friend Class frmMain
 
         ' now put the new page in place
         Page(WhichPage).Image = PageCopy
-        NewPage.Dispose()
+        Frame.Dispose()
         OldPage.Dispose()
         Shown.Dispose()
     End Sub
@@ -179,15 +179,15 @@ Partial Friend Class frmMain
 
     Private Sub PagePrinter_AddImage(ByVal PageIndex As Integer, ByVal ImageIndex As Integer, ByVal LeftBorder As Single, ByVal LineNumber As Integer) Handles PagePrinter.AddImage
         On Error GoTo ErrHandler
-        Dim Lhs As Single
-        Dim Tpp As Single
+        Dim ImageLeft As Single
+        Dim ImageTop As Single
 
 
-        ' Centre the image: a page 400 wide and an image 300 wide give Lhs 50. The top is the
+        ' Centre the image: a page 400 wide and an image 300 wide give ImageLeft 50. The top is the
         ' border plus whole lines: Top 20, LineNumber 3 and LineHeight 18 give 74.
-        Lhs = CSng((Page(PageIndex).Width - Images(ImageIndex).Width) / 2)
-        Tpp = cBorders.Top + LineNumber * cLex.LineHeight
-        PagePrinter.PaintPictureBox(Page(PageIndex), Images(ImageIndex), Lhs, Tpp)
+        ImageLeft = CSng((Page(PageIndex).Width - Images(ImageIndex).Width) / 2)
+        ImageTop = cBorders.Top + LineNumber * cLex.LineHeight
+        PagePrinter.PaintPictureBox(Page(PageIndex), Images(ImageIndex), ImageLeft, ImageTop)
         Return
 
 ErrHandler:
@@ -296,7 +296,7 @@ ErrHandler:
         ' are applied.
         N = CInt(Val(InputBox("Enter the font size", , CStr(CurrentFont.SizeInPoints))))
         If N > 6 And N <= 48 Then
-            ChangeFontSize(Int(N), False)
+            ChangeFontSize(N, False)
         End If
         Working = False
         Return
@@ -482,7 +482,7 @@ ErrHandler:
 
     Private Sub Page_MouseUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.MouseEventArgs)
         ' Tag holds the page index: 0 for left, 1 for right.
-        Dim w As Short = CShort(eventSender.tag)
+        Dim PageIndex As Short = CShort(eventSender.tag)
         If eventArgs.Button = System.Windows.Forms.MouseButtons.Left Then
             ' In single-page mode a click moves forward and Ctrl+click moves back. In two-page
             ' mode the left page goes back and the right goes forward.
@@ -493,7 +493,7 @@ ErrHandler:
                     ShowNextPage()
                 End If
             Else
-                If w = 0 Then
+                If PageIndex = ePages.Left Then
                     ShowPrevPage()
                 Else
                     ShowNextPage()

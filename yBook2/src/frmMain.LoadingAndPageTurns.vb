@@ -455,7 +455,7 @@ Partial Friend Class frmMain
 			NoShape()
 
 		Catch ex As Exception
-			cLog.AddAction(ex, System.Reflection.MethodInfo.GetCurrentMethod)
+			cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod)
 			Loaded = False
 		End Try
 
@@ -505,7 +505,7 @@ LoadEnd:
 		If CurrentPage + 1 < cLex.NumberPages() Then
 			Dim i As Integer
 
-			Dim wC As Integer
+			Dim PageW As Integer
 			Dim pgBmp As Bitmap
 
 			' Instant mode draws straight into the existing image with no animation.
@@ -518,63 +518,63 @@ LoadEnd:
 				Exit Sub
 			End If
 
-			wC = Page(1).Width
-			Dim h As Integer = Page(1).Height
+			PageW = Page(1).Width
+			Dim PageH As Integer = Page(1).Height
 
 			TransparentPageTurnColours()
 
-			Dim Debug1 As New Bitmap(wC, h)
+			Dim PageCopy As New Bitmap(PageW, PageH)
 			Dim g As Graphics
-			PlotOnPage(Debug1, ePages.Right, CurrentPage + 3)
+			PlotOnPage(PageCopy, ePages.Right, CurrentPage + 3)
 
 
 			' The frame delay starts at 10 ms and drops 1 ms per frame down to 1 ms, so the turn
 			' speeds up.
-			Dim iLastFrameTime As Integer = 10
+			Dim FrameDelay As Integer = PageSweepDelay
 
-			Dim Last As New Bitmap(wC, h)
+			Dim OldPage As New Bitmap(PageW, PageH)
 			Dim Shown As Image = Page(1).Image
-			g = Graphics.FromImage(Last)
+			g = Graphics.FromImage(OldPage)
 			g.DrawImage(Shown, 0, 0)
 			g.Dispose()
 
-			Dim d As New Bitmap(wC, h)
-			' Each frame squeezes the old page into width wC - i from the left, uncovering the new
+			Dim Frame As New Bitmap(PageW, PageH)
+			' Each frame squeezes the old page into width PageW - i from the left, uncovering the new
 			' page on the right.
-			For i = 0 To wC Step PageTurnW
+			For i = 0 To PageW Step PageTurnW
 
-				g = Graphics.FromImage(d)
+				g = Graphics.FromImage(Frame)
 				g.DrawImage(Me.picTexture.BackgroundImage, 0, 0)
-				g.DrawImage(Debug1, 0, 0)
+				g.DrawImage(PageCopy, 0, 0)
 				' The texture goes under the squeezed page so that its transparent areas show
 				' paper.
-				g.DrawImage(Me.picTexture.BackgroundImage, 0, 0, wC - i, h)
-				g.DrawImage(Last, 0, 0, wC - i, h)
-				g.FillRectangle(PageTurnBrush, New Rectangle(0, 0, wC - i, h))
-				' The fold line is skipped on the first frame, where it would fall at x = wC, just
+				g.DrawImage(Me.picTexture.BackgroundImage, 0, 0, PageW - i, PageH)
+				g.DrawImage(OldPage, 0, 0, PageW - i, PageH)
+				g.FillRectangle(PageTurnBrush, New Rectangle(0, 0, PageW - i, PageH))
+				' The fold line is skipped on the first frame, where it would fall at x = PageW, just
 				' past the edge.
-				If i > 0 Then g.DrawLine(PageTurnPen, wC - i, 0, wC - i, h)
+				If i > 0 Then g.DrawLine(PageTurnPen, PageW - i, 0, PageW - i, PageH)
 				g.Dispose()
 
 				Page(1).SuspendLayout()
-				' The same bitmap d is redrawn and reassigned every frame.
-				Page(1).Image = d
+				' The same bitmap Frame is redrawn and reassigned every frame.
+				Page(1).Image = Frame
 				Page(1).ResumeLayout()
 
 				cDelay.DoEvents()
 				MakeShadeDarker()
 
-				cDelay.Sleep(iLastFrameTime)
-				If iLastFrameTime > 1 Then iLastFrameTime -= 1
+				cDelay.Sleep(FrameDelay)
+				If FrameDelay > 1 Then FrameDelay -= 1
 
 			Next
 
-			' The loop can stop short of wC, so the finished page is set explicitly. For example,
-			' wC 305 with step 10 stops at i = 300.
-			Page(1).Image = Debug1
+			' The loop can stop short of PageW, so the finished page is set explicitly. For example,
+			' PageW 305 with step 10 stops at i = 300.
+			Page(1).Image = PageCopy
 			' The frame, the snapshot and the page that was shown are no longer on screen.
-			d.Dispose()
-			Last.Dispose()
+			Frame.Dispose()
+			OldPage.Dispose()
 			Shown.Dispose()
 
 		End If
@@ -584,7 +584,7 @@ LoadEnd:
 		If CurrentPage < cLex.NumberPages() - 1 Then
 			Dim i As Integer
 
-			Dim wC As Integer
+			Dim PageW As Integer
 			Dim pgBmp As Bitmap
 
 
@@ -597,53 +597,53 @@ LoadEnd:
 				Exit Sub
 			End If
 
-			wC = Page(0).Width
-			Dim h As Integer = Page(0).Height
+			PageW = Page(0).Width
+			Dim PageH As Integer = Page(0).Height
 
-			Dim iLastFrameTime As Integer = 10
+			Dim FrameDelay As Integer = PageSweepDelay
 
 			' The left page uses solid turn colours, while the right page uses transparent ones.
 			SolidPageTurnColours()
 
-			Dim Debug1 As New Bitmap(wC, h)
+			Dim PageCopy As New Bitmap(PageW, PageH)
 			Dim g As Graphics
-			PlotOnPage(Debug1, ePages.Left, CurrentPage + 2)
+			PlotOnPage(PageCopy, ePages.Left, CurrentPage + 2)
 
 
-			Dim Last As New Bitmap(wC, h)
+			Dim OldPage As New Bitmap(PageW, PageH)
 			Dim Shown As Image = Page(0).Image
-			g = Graphics.FromImage(Last)
+			g = Graphics.FromImage(OldPage)
 			g.DrawImage(Shown, 0, 0)
 			g.Dispose()
 
-			Dim d As New Bitmap(wC, h)
-			For i = 0 To wC Step PageTurnW
+			Dim Frame As New Bitmap(PageW, PageH)
+			For i = 0 To PageW Step PageTurnW
 
-				g = Graphics.FromImage(d)
+				g = Graphics.FromImage(Frame)
 				g.DrawImage(Me.picTexture.BackgroundImage, 0, 0)
-				g.DrawImage(Last, 0, 0)
+				g.DrawImage(OldPage, 0, 0)
 
 				' The new left page grows leftwards from the spine, stretched into width i.
-				g.DrawImage(Me.picTexture.BackgroundImage, wC - i, 0, i, h)
-				g.DrawImage(Debug1, wC - i, 0, i, h)
-				g.FillRectangle(PageTurnBrush, New Rectangle(wC - i, 0, i, h))
-				g.DrawLine(PageTurnPen, wC - i, 0, wC - i, h)
+				g.DrawImage(Me.picTexture.BackgroundImage, PageW - i, 0, i, PageH)
+				g.DrawImage(PageCopy, PageW - i, 0, i, PageH)
+				g.FillRectangle(PageTurnBrush, New Rectangle(PageW - i, 0, i, PageH))
+				g.DrawLine(PageTurnPen, PageW - i, 0, PageW - i, PageH)
 				g.Dispose()
 
-				Page(0).Image = d
+				Page(0).Image = Frame
 
 				MakeShadeLighter()
 
 				cDelay.DoEvents()
 
-				cDelay.Sleep(iLastFrameTime)
-				If iLastFrameTime > 1 Then iLastFrameTime -= 1
+				cDelay.Sleep(FrameDelay)
+				If FrameDelay > 1 Then FrameDelay -= 1
 
 			Next
 
-			Page(0).Image = Debug1
-			d.Dispose()
-			Last.Dispose()
+			Page(0).Image = PageCopy
+			Frame.Dispose()
+			OldPage.Dispose()
 			Shown.Dispose()
 
 		End If

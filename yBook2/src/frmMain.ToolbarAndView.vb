@@ -85,7 +85,7 @@ Partial Friend Class frmMain
         ' i.e. "Saving program settings"
         If cStatus.Hidden Then Exit Sub
 
-        cStatus.ShowOnStatus((cLang.GetTranslation(strProgress)))
+        cStatus.ShowOnStatus(cLang.GetTranslation(strProgress))
     End Sub
 
     Private Sub tsmPageSetup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmPageSetup.Click, cmdPageSetup.Click
@@ -266,12 +266,12 @@ Partial Friend Class frmMain
     Private Sub tsmCopyToClipboard_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsmCopyToClipboard.Click
         ' Any error is logged and then execution resumes at the next statement, so the copy may go
         ' ahead with partial text.
-        On Error GoTo L0
+        On Error GoTo ErrHandler
         Dim sText As String = ""
         Dim bOK As Boolean = True
-        ' ClickedPage 1, the value of ePages.Right, copies CurrentPage. Any other value copies
-        ' CurrentPage - 1. If that page doesn't exist, the clipboard is left untouched.
-        If ClickedPage = 1 Then
+        ' ClickedPage ePages.Right copies CurrentPage, any other value CurrentPage - 1. If that
+        ' page doesn't exist, the clipboard is left untouched.
+        If ClickedPage = ePages.Right Then
             If CurrentPage <= cLex.NumberPages Then
                 sText = cLex.Page(CurrentPage).Text()
             Else
@@ -287,7 +287,7 @@ Partial Friend Class frmMain
             My.Computer.Clipboard.SetText(sText)
         End If
         Exit Sub
-L0:
+ErrHandler:
         cLog.AddAction(Err.Description, System.Reflection.MethodBase.GetCurrentMethod())
         Resume Next
     End Sub
