@@ -262,13 +262,11 @@ ErrHandler:
     End Function
 
     Private Sub frmMain_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim Cancel As Boolean = eventArgs.Cancel
-        Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
         On Error GoTo ErrHandler
 
         ' Quit runs only for a user close while not busy; other close reasons skip it.
         If Not Working Then
-            If UnloadMode = CloseReason.UserClosing Then
+            If eventArgs.CloseReason = CloseReason.UserClosing Then
 
                 Quit()
             End If
@@ -277,7 +275,6 @@ ErrHandler:
 ErrHandler:
         cLog.AddAction(Err.Description, System.Reflection.MethodBase.GetCurrentMethod())
         Resume Next
-        eventArgs.Cancel = Cancel
     End Sub
 
     Private Sub Label1_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)

@@ -14,7 +14,7 @@ Friend Class frmMyBooks
 	
 	Private Sub cmdAmazon_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAmazon.Click
 		
-		Dim mSearchString, mExtraString As String
+		Dim mSearchString As String
 		
 		mSearchString = (Me.txtAuthor.Text & " ") & Me.txtTitle.Text
 		
@@ -81,7 +81,6 @@ Friend Class frmMyBooks
 	Private Sub cmdRemoveText_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRemoveText.Click
 		
 		Dim iLoop As Short
-		Dim mOldFilename As String
 		Dim mNewFilename As String
 		
 		For iLoop = 0 To ListFiles.Items.Count - 1
@@ -209,14 +208,14 @@ Errsub:
 	End Sub
 	
 	Private Sub cmdToggleComma_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdToggleComma.Click
-		Dim k As Short
+		Dim LastSpace As Short
 		
 		' This acts only when there is no comma yet. It puts a comma before the last word, so
 		' "John Smith" becomes "John, Smith".
 		If InStr(txtAuthor.Text, ",") = 0 Then
-			k = InStrRev(txtAuthor.Text, " ")
+			LastSpace = InStrRev(txtAuthor.Text, " ")
 			' A one-word author has no last word to set apart.
-			If k > 0 Then txtAuthor.Text = Strings.Left(txtAuthor.Text, k - 1) & ", " & Mid(txtAuthor.Text, k + 1)
+			If LastSpace > 0 Then txtAuthor.Text = Strings.Left(txtAuthor.Text, LastSpace - 1) & ", " & Mid(txtAuthor.Text, LastSpace + 1)
 		End If
 	End Sub
 	
@@ -226,10 +225,7 @@ Errsub:
 	End Sub
 	
 	Private Sub frmMyBooks_KeyUp(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
-		Dim KeyCode As Short = eventArgs.KeyCode
-		Dim Shift As Short = eventArgs.KeyData \ &H10000
-		
-        If KeyCode = 113 Then ' F2
+        If eventArgs.KeyCode = Keys.F2 Then
             If Me.ListFiles.FocusedItem IsNot Nothing Then
                 Me.ListFiles.FocusedItem.BeginEdit()
             End If
@@ -263,18 +259,12 @@ Errsub:
     End Sub
 
     Private Sub frmMyBooks_FormClosing(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Dim Cancel As Boolean = eventArgs.Cancel
-        Dim UnloadMode As System.Windows.Forms.CloseReason = eventArgs.CloseReason
-
         ' A user close chooses no book; the dialog is only hidden, so the caller can still read
         ' SelectedFile. Read's close (Mono reports it as a user close too) keeps its SelectedFile.
-        If UnloadMode = CloseReason.UserClosing And Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
+        If eventArgs.CloseReason = CloseReason.UserClosing And Me.DialogResult <> System.Windows.Forms.DialogResult.OK Then
             Me.SelectedFile = ""
             Me.SaveLocalSettings()
         End If
-
-        ' Cancel is a local copy, so it has to be written back.
-        eventArgs.Cancel = Cancel
     End Sub
 
     Private Sub ListFiles_AfterLabelEdit(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.LabelEditEventArgs) Handles ListFiles.AfterLabelEdit
@@ -283,7 +273,6 @@ Errsub:
         ' or pressing F2, rename the file and then update the tag and
         ' the display text.
         '----------------
-        Dim Cancel As Boolean = eventArgs.CancelEdit
         Dim Label As String = eventArgs.Label
         Dim mNewName As String
 
@@ -429,9 +418,8 @@ Errsub:
 		Dim mFilenames As New clsCollection(Of String)
 		Dim iLoop As Short
 		Dim mNode As System.Windows.Forms.TreeNode
-		Dim sAuthor, sBook As String
-		Dim a() As String
-		Dim iCur, iTop As Short
+		Dim PathParts() As String
+		Dim ParentIndex, LastPart As Short
 		Dim mParent As String
 
 		On Error Resume Next
@@ -452,14 +440,14 @@ Errsub:
         For iLoop = 1 To mFilenames.Count
             ' Paths are relative to the book path. When there are at least two levels, the node
             ' goes in at the index of the node keyed by the parent folder name.
-            a = Split(mFilenames(iLoop), "\")
-            iTop = UBound(a)
-            If iTop > 1 Then
-                mParent = a(iTop - 2)
-                iCur = TreeFolders.Nodes.Item(mParent).Index
-                mNode = TreeFolders.Nodes.Insert(iCur, a(iTop - 1), a(iTop - 1))
+            PathParts = Split(mFilenames(iLoop), "\")
+            LastPart = UBound(PathParts)
+            If LastPart > 1 Then
+                mParent = PathParts(LastPart - 2)
+                ParentIndex = TreeFolders.Nodes.Item(mParent).Index
+                mNode = TreeFolders.Nodes.Insert(ParentIndex, PathParts(LastPart - 1), PathParts(LastPart - 1))
             Else
-                mNode = TreeFolders.Nodes.Insert(1, a(iTop - 1), a(iTop - 1))
+                mNode = TreeFolders.Nodes.Insert(1, PathParts(LastPart - 1), PathParts(LastPart - 1))
             End If
             ' The tag holds the full folder path used by DisplayClickedFolder.
             mNode.Tag = (cFile.AddSlashIfMissing(txtBookPath.Text) & mFilenames(iLoop))
@@ -479,10 +467,9 @@ Errsub:
 	
 	Private Sub DisplayClicked(ByRef Filename As String)
 
-        Dim mOneFile As String
         Dim iLoop As Integer
         Dim mText As String = ""
-        Dim mNode As System.Windows.Forms.ListViewItem
+        Dim mEntry As System.Windows.Forms.ListViewItem
         Dim mImageShown As Boolean
 
         On Error Resume Next
@@ -501,13 +488,13 @@ Errsub:
             Me.cmdIsTitle.Visible = False
             Me.ListZipContents.Visible = True
             For iLoop = 1 To mUnZip.ZipTotalFiles
-                mNode = ListZipContents.Items.Add(cText.cTrim(mUnZip.FileNamesWithForwardSlashes(iLoop)))
+                mEntry = ListZipContents.Items.Add(cText.cTrim(mUnZip.FileNamesWithForwardSlashes(iLoop)))
                 ' DisplayImage opens the archive named in the tag.
-                mNode.Tag = cFile.ConvertSlashes(Filename)
+                mEntry.Tag = cFile.ConvertSlashes(Filename)
                 If Not mImageShown Then
-                    If cText.StringContains(mNode.Text, ".jpg") Or cText.StringContains(mNode.Text, ".gif") Then
+                    If cText.StringContains(mEntry.Text, ".jpg") Or cText.StringContains(mEntry.Text, ".gif") Then
                         mImageShown = True
-                        DisplayImage(mNode)
+                        DisplayImage(mEntry)
                     End If
                 End If
             Next iLoop
@@ -590,13 +577,13 @@ Errsub:
 
     End Sub
 
-    Private Sub CopyText(ByRef Text1 As System.Windows.Forms.RichTextBox, ByRef DestBox As System.Windows.Forms.TextBox)
+    Private Sub CopyText(ByRef SourceBox As System.Windows.Forms.RichTextBox, ByRef DestBox As System.Windows.Forms.TextBox)
         Dim mTmp As String
 
         ' With nothing selected, the destination box is left unchanged.
-        If Text1.SelectionLength = 0 Then Exit Sub
+        If SourceBox.SelectionLength = 0 Then Exit Sub
 
-        mTmp = Mid(Text1.Text, Text1.SelectionStart + 1, Text1.SelectionLength)
+        mTmp = Mid(SourceBox.Text, SourceBox.SelectionStart + 1, SourceBox.SelectionLength)
         mTmp = cText.CleanCRLFF(mTmp)
         mTmp = Trim(mTmp)
         DestBox.Text = mTmp
