@@ -56,15 +56,13 @@ Class clsConvertHTML
     End Sub
 
     Private Sub ParseImages(Filepath As String, FileText As String)
-        Dim cEx As Exception = Nothing
-
         Try
             RaiseEvent Progress("Converting Images")
 
             Images.ClearAll()
             Images.LoadAllImages(Filepath, FileText, False)
 
-        Catch cEx
+        Catch cEx As Exception
             cLog.AddAction(cEx, System.Reflection.MethodBase.GetCurrentMethod())
             RaiseEvent Progress(cEx.Message)
         End Try

@@ -31,8 +31,8 @@ Class clsConvertPara
       cHtml.CutOffNull(TXTstring)
 
       'Need to make sure we cope with end of line markers on a single Mac line without a tab, but with quotes
-      SeekAndReplace(TXTstring, vbCrLf, Chr(13))    'Replace all CR LFs with CRs, messing up Mac files otherwise.
-      SeekAndReplace(TXTstring, vbLf, Chr(13))     'Replace all LFs and CRs with CRs.
+      SeekAndReplace(TXTstring, vbCrLf, vbCr)    'Replace all CR LFs with CRs, messing up Mac files otherwise.
+      SeekAndReplace(TXTstring, vbLf, vbCr)     'Replace all LFs and CRs with CRs.
 
       ' Once all the end of lines are standardised, there is no way in RTF to use Tabs to signify
       ' indentations at end of line, as the tab is supposed to be used to tabulate the lines
@@ -50,7 +50,7 @@ Class clsConvertPara
       SeekAndReplace(TXTstring, Chr(146), "'")      'Fix quotes
       SeekAndReplace(TXTstring, Chr(147), """")     'Fix quotes
       SeekAndReplace(TXTstring, Chr(148), """")     'Fix quotes
-      SeekAndReplace(TXTstring, Chr(13) & "Chapter ", Chr(9) & vbLf & "Chapter ")    'Fix missing paragraphs on chapters
+      SeekAndReplace(TXTstring, vbCr & "Chapter ", vbTab & vbLf & "Chapter ")    'Fix missing paragraphs on chapters
 
       'Need to measure the amount of space on the line to determine whether a new paragraph has been identified
       'If it has less characters (spaces) than the runlength, then a new paragraph has NOT been identified, and the spaces are purely trailing white space
@@ -64,19 +64,19 @@ Class clsConvertPara
       Do
         SpaceString = Space(Runlength)                          'Create string of runlength spaces
         If Not TXTstring.Contains(SpaceString) Then
-          RaiseEvent Progress("Trimming from " & CStr(Runlength) & "extra spaces")
+          RaiseEvent Progress("Trimming from " & Runlength & "extra spaces")
           'There aren't this many spaces after a carriage return
           Exit Do
         Else
-          SeekAndReplace(TXTstring, Chr(34) & SpaceString & Chr(13), Chr(34) & Chr(9) & vbLf) 'After closing quote
-          SeekAndReplace(TXTstring, "'" & SpaceString & Chr(13), "'" & Chr(9) & vbLf) 'After closing quote
-          SeekAndReplace(TXTstring, "</B>" & SpaceString & Chr(13), "</B>" & Chr(9) & vbLf) 'Close any bold before closing a paragraph
-          SeekAndReplace(TXTstring, "</I>" & SpaceString & Chr(13), "</I>" & Chr(9) & vbLf) 'Close any italics before closing a paragraph
-          SeekAndReplace(TXTstring, "</U>" & SpaceString & Chr(13), "</U>" & Chr(9) & vbLf)
+          SeekAndReplace(TXTstring, Chr(34) & SpaceString & vbCr, Chr(34) & vbTab & vbLf) 'After closing quote
+          SeekAndReplace(TXTstring, "'" & SpaceString & vbCr, "'" & vbTab & vbLf) 'After closing quote
+          SeekAndReplace(TXTstring, "</B>" & SpaceString & vbCr, "</B>" & vbTab & vbLf) 'Close any bold before closing a paragraph
+          SeekAndReplace(TXTstring, "</I>" & SpaceString & vbCr, "</I>" & vbTab & vbLf) 'Close any italics before closing a paragraph
+          SeekAndReplace(TXTstring, "</U>" & SpaceString & vbCr, "</U>" & vbTab & vbLf)
           ' Two quotes separated only by spaces are split into separate paragraphs, as happens
           ' with back-to-back dialogue.
-          SeekAndReplace(TXTstring, Chr(34) & SpaceString & Chr(34), Chr(34) & Chr(9) & vbLf & Chr(34))
-          SeekAndReplace(TXTstring, "'" & SpaceString & "'", "'" & Chr(9) & vbLf & "'")
+          SeekAndReplace(TXTstring, Chr(34) & SpaceString & Chr(34), Chr(34) & vbTab & vbLf & Chr(34))
+          SeekAndReplace(TXTstring, "'" & SpaceString & "'", "'" & vbTab & vbLf & "'")
           If Runlength = 15 Then RaiseEvent Progress("Pondering the meaning of life")
 
         End If
@@ -93,7 +93,7 @@ Class clsConvertPara
           SpaceStringLength = Runlength - 1
           Exit Do
         Else
-          SeekAndReplace(TXTstring, Chr(13) & SpaceString & Chr(13), Chr(9) & vbLf)
+          SeekAndReplace(TXTstring, vbCr & SpaceString & vbCr, vbTab & vbLf)
           SeekAndReplace(TXTstring, vbTab & vbLf & SpaceString & vbTab & vbLf, vbTab & vbLf)
         End If
         Runlength += 1
@@ -103,19 +103,19 @@ Class clsConvertPara
         ' Need to remove all other spaces after a CR from there down to no spaces found
         For RL As Int32 = SpaceStringLength To 1 Step -1
           SpaceString = Space(RL)
-          SeekAndReplace(TXTstring, Chr(13) & SpaceString, Chr(9) & vbLf)
+          SeekAndReplace(TXTstring, vbCr & SpaceString, vbTab & vbLf)
         Next
       End If
 
       RaiseEvent Progress("Applying bold and italics")
       ' Full Stop, Exclamation and Question Mark followed by a Carriage Return
       '  split it into a different line in the .PARA file
-      SeekAndReplace(TXTstring, "</I>" & vbCr, "</I>" & Chr(9) & vbLf)
-      SeekAndReplace(TXTstring, "</B>" & vbCr, "</B>" & Chr(9) & vbLf)
-      SeekAndReplace(TXTstring, "</U>" & vbCr, "</U>" & Chr(9) & vbLf)
-      SeekAndReplace(TXTstring, "." & vbCr, "." & Chr(9) & vbLf)
-      SeekAndReplace(TXTstring, "!" & vbCr, "!" & Chr(9) & vbLf)
-      SeekAndReplace(TXTstring, "?" & vbCr, "?" & Chr(9) & vbLf)
+      SeekAndReplace(TXTstring, "</I>" & vbCr, "</I>" & vbTab & vbLf)
+      SeekAndReplace(TXTstring, "</B>" & vbCr, "</B>" & vbTab & vbLf)
+      SeekAndReplace(TXTstring, "</U>" & vbCr, "</U>" & vbTab & vbLf)
+      SeekAndReplace(TXTstring, "." & vbCr, "." & vbTab & vbLf)
+      SeekAndReplace(TXTstring, "!" & vbCr, "!" & vbTab & vbLf)
+      SeekAndReplace(TXTstring, "?" & vbCr, "?" & vbTab & vbLf)
 
       If gReformat Then
         RaiseEvent Progress("Constructing paragraphs")
@@ -178,7 +178,7 @@ Class clsConvertPara
   Private Function SeekAndReplace(ByRef TxtString As String, Lookfor As String, Replacewith As String) As Boolean
     'Finds the text in Lookfor in the string TxtString and replaces it with Replacewith.
     'returns true if Lookfor is found.
-      If (InStr(TxtString, Lookfor)) Then
+      If InStr(TxtString, Lookfor) > 0 Then
         TxtString = TxtString.Replace(Lookfor, Replacewith)
         Return True
       End If

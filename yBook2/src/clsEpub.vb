@@ -25,31 +25,31 @@ Public Class clsEpub
         Try
             Dim cUnZip As New clsUnzipToString
             Dim cUnzipZip As New clsUnZip(EpubFile)
-            Dim Manifest As String = ""
-            Manifest = cUnZip.UnzipToString(EpubFile, ContentFile)
-            If Manifest.Length = 0 Then Throw New Exception("Failed to locate content.opf in the epub file. Cannot read this book.")
-            Dim Contents(0) As String
-            If Not cXML.ExtractXMLArray(Manifest, "<manifest>", "</manifest>", "/>", Contents) Then Throw New Exception("Unable to extract the manifest from content.opf. Cannot read this book.")
+            Dim OpfText As String = ""
+            OpfText = cUnZip.UnzipToString(EpubFile, ContentFile)
+            If OpfText.Length = 0 Then Throw New Exception("Failed to locate content.opf in the epub file. Cannot read this book.")
+            Dim ManifestItems(0) As String
+            If Not cXML.ExtractXMLArray(OpfText, "<manifest>", "</manifest>", "/>", ManifestItems) Then Throw New Exception("Unable to extract the manifest from content.opf. Cannot read this book.")
             Dim FileName As String = ""
             Dim ImageName As String = ""
-            Dim FcontTxt As String = ""
+            Dim ChapterHtml As String = ""
             Dim FullHTML As String = "<html><body>"
             Dim colImages As New Collection
-            For Each Line As String In Contents
+            For Each Line As String In ManifestItems
                 If Line.Length > 0 Then
                     If Line.Contains(".html") Or Line.Contains(".xhtml") Or Line.Contains(".htm") Then
                         ' get filename
                         FileName = cXML.ExtractBetweenTags(Line, "href=""", """")
                         ' trim from / if necessary
                         If FileName.Contains("/") Then FileName = Mid(FileName, InStr(FileName, "/") + 1)
-                        FcontTxt = cUnZip.UnzipToString(EpubFile, FileName)
+                        ChapterHtml = cUnZip.UnzipToString(EpubFile, FileName)
                         ' extract body
-                        FcontTxt = cXML.ExtractWithTags(FcontTxt, "<body", "</body>")
+                        ChapterHtml = cXML.ExtractWithTags(ChapterHtml, "<body", "</body>")
                         ' remove heads, xml etc - <body ... > etc
-                        FcontTxt = cHtml.ReplaceBetweenTags(FcontTxt, "<body", ">", "")
-                        FcontTxt = Replace(FcontTxt, "<body>", "")
-                        FcontTxt = Replace(FcontTxt, "</body>", "")
-                        FullHTML &= FcontTxt
+                        ChapterHtml = cHtml.ReplaceBetweenTags(ChapterHtml, "<body", ">", "")
+                        ChapterHtml = Replace(ChapterHtml, "<body>", "")
+                        ChapterHtml = Replace(ChapterHtml, "</body>", "")
+                        FullHTML &= ChapterHtml
                     ElseIf Line.Contains("image/") Then
                         ' try to extract the image
                         Try
@@ -133,7 +133,7 @@ Friend Class clsImages
     Public Sub LoadAllImages(SourcePath As String, ByRef LoadedString As String, Preconverted As Boolean)
         ' Any error is logged and execution carries on with the next statement.
         On Error GoTo HandleError
-        Dim EndPos As Integer, StartPos As Integer, TagLength As String
+        Dim EndPos As Integer, StartPos As Integer
         Dim RestLength As Integer
         Dim Tag As String
         Dim Filename As String
@@ -312,16 +312,16 @@ ErrorHandler:
 
     End Function
 
-    Private Sub PDB_Progress(Message As String, Count As Short, CUrrent As Short) Handles PDB.Progress
+    Private Sub PDB_Progress(Message As String, Count As Short, Current As Short) Handles PDB.Progress
         ' The part counter is added only when both the count and the current part are positive.
-        If Count > 0 And CUrrent > 0 Then
-            RaiseEvent Progress(cLang.GetTranslation(Message) & " part " & CUrrent & " of " & Count)
+        If Count > 0 And Current > 0 Then
+            RaiseEvent Progress(cLang.GetTranslation(Message) & " part " & Current & " of " & Count)
         Else
             RaiseEvent Progress(cLang.GetTranslation(Message))
         End If
     End Sub
 
-    Private Sub PDB_Error_Renamed(Message As String) Handles PDB.Error_Renamed
+    Private Sub PDB_ConvertError(Message As String) Handles PDB.ConvertError
         ' The mouse cursor is restored before the error is reported.
         cSubs.NormalMouse()
         RaiseEvent Progress(cLang.GetTranslation(Message))

@@ -11,12 +11,10 @@ Friend Class clsPDBConv
     Private SaveMapFile As Boolean = False
 
     'Progress event used when converting file
-    'Count and CUrrent refer to number of parts
-    Public Event Progress(ByVal Message As String, ByVal Count As Short, ByVal CUrrent As Short)
-    Public Event Error_Renamed(ByVal Message As String) 'Used to signal Error
+    'Count and Current refer to number of parts
+    Public Event Progress(ByVal Message As String, ByVal Count As Short, ByVal Current As Short)
+    Public Event ConvertError(ByVal Message As String) 'Used to signal Error
     Public ConvertedString As String
-
-    Const Debugging As Boolean = True
 
     '################### DOCUMENT HEADER TYPE #####################
     Private Structure DocHeaderType 'PDB
@@ -165,7 +163,7 @@ Friend Class clsPDBConv
         End Sub
     End Structure
     '**************************************************************
-    '******************** PRCNotReaderHeader HDR ******************
+    '******************** PNRd header ******************
     Private Structure PNRDHeaderType ' SK type
         ' Offset    Length      Description and sample value
         ' Rel
@@ -222,7 +220,7 @@ Friend Class clsPDBConv
         Dim TheText As String = ""
         Dim NumRecs As Integer
         Dim IsCompressed As Boolean
-        Dim Len1 As Integer
+        Dim DocVersion As Integer
         Dim StartPos As Integer
         Dim Size As Integer
         Dim DataType As String
@@ -240,7 +238,7 @@ Friend Class clsPDBConv
             'First, load the text file in binary and check it
             Dim PDBFormat As Boolean
             If cFile.FileExists(Filename) = False Then
-                RaiseEvent Error_Renamed(cLang.GetTranslation("File does not exist"))
+                RaiseEvent ConvertError(cLang.GetTranslation("File does not exist"))
                 GoTo ExitSub
             End If
             RaiseEvent Progress(cLang.GetTranslation("Loading..."), 0, 0)
@@ -248,7 +246,7 @@ Friend Class clsPDBConv
             cFile.LoadTextFile(Filename, TheText, False)
             If Len(TheText) < 79 Then
                 NormalMouse()
-                RaiseEvent Error_Renamed(cLang.GetTranslation("File is too short."))
+                RaiseEvent ConvertError(cLang.GetTranslation("File is too short."))
                 GoTo ExitSub
             End If
             cSettings.sSet("DefaultPath", cFile.PathOnly(Filename))
@@ -291,7 +289,7 @@ Friend Class clsPDBConv
                         NormalMouse()
                         MsgBox(cLang.GetTranslation("Sorry, I don't recognise PDB format") & " " & DataType)
                     End If
-                    RaiseEvent Error_Renamed(cLang.GetTranslation("Unrecognised file format."))
+                    RaiseEvent ConvertError(cLang.GetTranslation("Unrecognised file format."))
                     GoTo ExitSub
             End Select
 
@@ -386,15 +384,15 @@ Friend Class clsPDBConv
 
                 Size = BytesToNum(DropHeader.StoryLen, True)
 
-                Len1 = BytesToNum(DropHeader.Version, True)
+                DocVersion = BytesToNum(DropHeader.Version, True)
             Else
                 FileGet(FileNum, DBHeader)
                 Size = BytesToNum(DBHeader.StoryLen, True)
-                Len1 = BytesToNum(DBHeader.Version, True)
+                DocVersion = BytesToNum(DBHeader.Version, True)
             End If
-            If Len1 = Compressed Then
+            If DocVersion = Compressed Then
                 IsCompressed = True
-            ElseIf Len1 = UNCOMPRESSED Then
+            ElseIf DocVersion = UNCOMPRESSED Then
                 IsCompressed = False
             Else
                 FileClose()
@@ -555,7 +553,7 @@ ExitSub:
                         End If
                         CNT = 0
                         IDX = 0
-                        Ch3 = RotateThenSum(Ch1, Ch2, 8)
+                        Ch3 = ShiftThenSum(Ch1, Ch2, 8)
                         CNT = ShiftRight(Ch3 And &H3FFFS, 3)
                         IDX = CShort(Ch3 And (ShiftLeft(1, 3) - 1)) + 3
 
@@ -592,7 +590,6 @@ ExitSub:
                 End Select
 
             Loop While LoopC < Size
-            InIDE()
             BufIdx = BufIdx - 1
         Catch ex As Exception
             Decompress = False
@@ -603,7 +600,7 @@ ExitSub:
     '***************************************
 
     Public Function BytesToNum(ByRef ByteArray() As Byte, ByVal bUnsigned As Boolean) As Long
-        Dim FirstByte As Short
+        Dim LastIndex As Short
         Dim Mult As Long
         Dim LoopC As Integer
         Dim longVal As Long
@@ -611,10 +608,10 @@ ExitSub:
         Mult = 1
         longVal = 0
         Try
-            FirstByte = CShort(ByteArray.Length - 1)
-            longVal = longVal + ByteArray(FirstByte)
+            LastIndex = CShort(ByteArray.Length - 1)
+            longVal = longVal + ByteArray(LastIndex)
 
-            For LoopC = FirstByte - 1 To 0 Step -1
+            For LoopC = LastIndex - 1 To 0 Step -1
                 Mult = Mult * 256
                 If LoopC > 0 Then
                     longVal = longVal + ByteArray(LoopC) * Mult
@@ -824,7 +821,7 @@ ExitSub:
     End Function
 
     '***************************************
-    Private Function RotateThenSum(ByVal Ch1 As Short, ByVal Ch2 As Short, ByVal Count As Integer) As Integer
+    Private Function ShiftThenSum(ByVal Ch1 As Short, ByVal Ch2 As Short, ByVal Count As Integer) As Integer
 
         Return ((Ch1 And &HFF) << (Count)) + (Ch2 And &HFF)
 

@@ -77,8 +77,7 @@ Class clsPrintPage
     Dim SliceAdd As Single
     Dim TXTColour As SolidBrush = New SolidBrush(cPS.ForeColour)
 
-    Dim DoJustify As Boolean
-    If cPS.Justified Then DoJustify = True Else DoJustify = False
+    Dim DoJustify As Boolean = cPS.Justified
     Dim DoCentre As Boolean = False
     Dim Width As Integer = cSentence.Width
 
