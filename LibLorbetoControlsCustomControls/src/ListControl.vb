@@ -132,20 +132,20 @@ Partial Public Class ListControl
 #End Region
     Private Sub MeasureColumns()
         Dim G As Graphics = Graphics.FromImage(B)
-        Dim LargestWidth As SizeF
+        Dim TextSize As SizeF
         Dim Index As Integer = 0
         If UseHeaderRow Then
-            For Each Col As clsCell In Header.Cells
+            For Each Cell As clsCell In Header.Cells
                 ' Widths keeps the widest text seen for each column across the header and all
                 ' rows. Entries only grow; they never shrink when text shortens or rows are
                 ' deleted.
-                LargestWidth = G.MeasureString(Col.Text, MyFont)
+                TextSize = G.MeasureString(Cell.Text, MyFont)
                 If Index < Widths.Count Then
-                    If Widths(Index).Width < LargestWidth.Width Then
-                        Widths(Index) = LargestWidth
+                    If Widths(Index).Width < TextSize.Width Then
+                        Widths(Index) = TextSize
                     End If
                 Else
-                    Widths.Add(LargestWidth)
+                    Widths.Add(TextSize)
                 End If
                 Index += 1
             Next
@@ -153,17 +153,17 @@ Partial Public Class ListControl
 
         For Each Row As clsRow In GridRows
             Index = 0
-            For Each Col As clsCell In Row.Cells
+            For Each Cell As clsCell In Row.Cells
                 ' Empty cells are skipped for measuring, but Index still advances so later cells
                 ' stay in their own column.
-                If Col IsNot Nothing Then
-                    LargestWidth = G.MeasureString(Col.Text, MyFont)
+                If Cell IsNot Nothing Then
+                    TextSize = G.MeasureString(Cell.Text, MyFont)
                     If Index < Widths.Count Then
-                        If LargestWidth.Width > Widths(Index).Width Then
-                            Widths(Index) = LargestWidth
+                        If TextSize.Width > Widths(Index).Width Then
+                            Widths(Index) = TextSize
                         End If
                     Else
-                        Widths.Add(LargestWidth)
+                        Widths.Add(TextSize)
                     End If
                 End If
                 Index += 1
@@ -263,34 +263,33 @@ Partial Public Class ListControl
             ' while the body moves underneath.
             Dim G As Graphics = Graphics.FromImage(PicDisplay.BackgroundImage)
             DoClearBG(G, mvarBackColor)
-            Dim ScrollY As Integer = 0
+            Dim BodyTop As Integer = 0
             If UseHeaderRow Then
-                ScrollY = HeaderHeight() + 1
+                BodyTop = HeaderHeight() + 1
             End If
-            Dim BodyPosition As Integer = ScrollY
-            Dim Val As Integer = CustomScrollbar1.Value
+            Dim BodyPosition As Integer = BodyTop
+            Dim ScrollValue As Integer = CustomScrollbar1.Value
             ' ValMax is treated as the bottom scroll position. With the designer values (Maximum
             ' 100, LargeChange 10, SmallChange 1) it is 91.
             Dim ValMax As Integer = CustomScrollbar1.Maximum - CustomScrollbar1.LargeChange() + CustomScrollbar1.SmallChange
-            ' Despite its name, BgWidth holds the background image's height.
-            Dim BgWidth = PicDisplay.BackgroundImage.Height
+            Dim BgHeight = PicDisplay.BackgroundImage.Height
             ' The body only moves when header plus body are taller than the visible background;
             ' otherwise it stays just under the header.
-            If HeaderHeight() + B.Height > BgWidth Then
-                If Val = CustomScrollbar1.Minimum Then
-                    BodyPosition = ScrollY
-                ElseIf Val = ValMax Then
-                    BodyPosition = BgWidth - B.Height
+            If HeaderHeight() + B.Height > BgHeight Then
+                If ScrollValue = CustomScrollbar1.Minimum Then
+                    BodyPosition = BodyTop
+                ElseIf ScrollValue = ValMax Then
+                    BodyPosition = BgHeight - B.Height
                 Else
                     ' The body moves the scrolled fraction of the way from just under the header
                     ' to the bottom. With a 177 pixel background, a 23 pixel header, a 400 pixel
-                    ' body and Val 45 of 91, the offset is 23 + (177 - 400 - 23) * 0.4945, about -99.
-                    Dim PercentageScrolled As Single = Val / ValMax
-                    BodyPosition = ScrollY + (BgWidth - B.Height - ScrollY) * PercentageScrolled
+                    ' body and ScrollValue 45 of 91, the offset is 23 + (177 - 400 - 23) * 0.4945, about -99.
+                    Dim FractionScrolled As Single = ScrollValue / ValMax
+                    BodyPosition = BodyTop + (BgHeight - B.Height - BodyTop) * FractionScrolled
                 End If
             End If
             G.DrawImage(B, 0, BodyPosition)
-            ' Save this position for the mouse wheel
+            ' RowIndexAt finds the row under the mouse from this position.
             BitmapY = BodyPosition
             If UseHeaderRow Then
                 G.DrawImage(HB, 0, 0)
@@ -335,10 +334,10 @@ Partial Public Class ListControl
 
     Private Function GetRequiredBodyHeight() As Integer
         ' For example, 30 rows at font height 20 gives 602.
-        Dim NewRows As Integer = GridRows.Count * MyFont.Height + 2
+        Dim NewHeight As Integer = GridRows.Count * MyFont.Height + 2
         ' The floor of 20 keeps the body bitmap non-empty when there are no rows.
-        If NewRows < 20 Then NewRows = 20
-        Return NewRows
+        If NewHeight < 20 Then NewHeight = 20
+        Return NewHeight
     End Function
 
     Private Function GetRequiredHeaderHeight() As Integer
@@ -405,8 +404,8 @@ Partial Public Class ListControl
             ' Prepare to draw
             Dim OutputText As String
             Dim G As Graphics = Graphics.FromImage(HB)
-            Dim GridlineBrush As New Pen(Color.Gray, 1)
-            Dim GridlineShadeBrush As New Pen(Color.LightGray, 1)
+            Dim GridlinePen As New Pen(Color.Gray, 1)
+            Dim GridlineShadePen As New Pen(Color.LightGray, 1)
             ' Crisp and clear
             If Transparent Then
                 ' Over the magenta fill, anti-aliased edges would blend with magenta, so text is
@@ -423,7 +422,7 @@ Partial Public Class ListControl
             Dim Col As Integer = 0
             For Each Cell As clsCell In Header.Cells
                 ' Initialise
-                If Cell.Alignment = Nothing Or Cell.Alignment = Nothing Then
+                If Cell.Alignment = CellAlignment.None Then
                     Cell.Alignment = Header.DefaultAlignment
                 End If
 
@@ -440,8 +439,8 @@ Partial Public Class ListControl
                 RunningTotal += Widths(Col).Width + WidthPadding / 2
 
                 ' Draw the border
-                G.DrawLine(GridlineBrush, RunningTotal, RowTop, RunningTotal, RowTop + MyFont.Height)
-                G.DrawLine(GridlineShadeBrush, RunningTotal + 1, RowTop, RunningTotal + 1, RowTop + MyFont.Height)
+                G.DrawLine(GridlinePen, RunningTotal, RowTop, RunningTotal, RowTop + MyFont.Height)
+                G.DrawLine(GridlineShadePen, RunningTotal + 1, RowTop, RunningTotal + 1, RowTop + MyFont.Height)
 
                 ' Increment column number
                 Col += 1
@@ -501,8 +500,8 @@ Partial Public Class ListControl
             ' Set background of row
             Dim RowBG As Color = Row.BG
             If Row.Selected Then RowBG = DimOrBrighten(RowBG, 40)
-            Dim MyBrush As New Pen(Color.Gray, 2)
-            MyBrush.DashStyle = Drawing2D.DashStyle.Dot
+            Dim FocusPen As New Pen(Color.Gray, 2)
+            FocusPen.DashStyle = Drawing2D.DashStyle.Dot
             ' The row fill is 2 pixels taller than the row pitch. The next row, drawn later,
             ' covers the overlap.
             Using RowFill As New SolidBrush(RowBG)
@@ -512,8 +511,8 @@ Partial Public Class ListControl
             For Each Cell As clsCell In Row.Cells
                 If Cell IsNot Nothing Then
                     ' Initialise
-                    If Cell.Alignment = Nothing Or Cell.Alignment = Nothing Then
-                        If UseHeaderRow = True And Header.Cells.Count > 0 Then
+                    If Cell.Alignment = CellAlignment.None Then
+                        If UseHeaderRow And Header.Cells.Count > 0 Then
                             Cell.Alignment = Header.Cells(Index + 1).Alignment
                         Else
                             Cell.Alignment = Row.DefaultAlignment
@@ -525,13 +524,13 @@ Partial Public Class ListControl
                     HorzPos += WidthPadding / 2
                     If Index < Widths.Count Then
                         If RowBrush IsNot DefaultTextBrush Then RowBrush.Dispose()
-                        If Cell.FG = Nothing Then
+                        If Cell.FG = Color.Empty Then
                             RowBrush = DefaultTextBrush
                         Else
                             RowBrush = New SolidBrush(Cell.FG)
                         End If
 
-                        If Cell.BG <> Nothing Then
+                        If Cell.BG <> Color.Empty Then
                             Using CellFill As New SolidBrush(Cell.BG)
                                 G.FillRectangle(CellFill, HorzPos, VertPos, Widths(Index).Width, MyFont.Height + 2)
                             End Using
@@ -547,10 +546,10 @@ Partial Public Class ListControl
             Next
             ' Focus is matched by position in GridRows, not by Row.Index.
             If RowNumber = mvarFocusedRow Then
-                G.DrawRectangle(MyBrush, 0, VertPos + 1, B.Width - 1, MyFont.Height - 1)
+                G.DrawRectangle(FocusPen, 0, VertPos + 1, B.Width - 1, MyFont.Height - 1)
             End If
             If RowBrush IsNot DefaultTextBrush Then RowBrush.Dispose()
-            MyBrush.Dispose()
+            FocusPen.Dispose()
 
         Catch ex As Exception
             cLog.AddAction(ex, System.Reflection.MethodBase.GetCurrentMethod())
@@ -692,15 +691,15 @@ Partial Public Class ListControl
     End Sub
 
     Private Function ColIndexAt(MouseX As Integer) As Integer
-        Dim NodePosition As Integer = 0
+        Dim Boundary As Integer = 0
         Dim Index As Integer = 0
         Dim ReturnValue As Integer = -1
         For Each Size As SizeF In Widths
-            NodePosition += CInt(Size.Width) + WidthPadding
+            Boundary += CInt(Size.Width) + WidthPadding
             Index += 1
             ' Index is incremented before it is stored, so with widths 80 and 120 and padding 12,
             ' X 50 gives 1, X 150 gives 2, and anything past 224 gives -1.
-            If MouseX <= NodePosition Then
+            If MouseX <= Boundary Then
                 ReturnValue = Index
                 Exit For
             End If
