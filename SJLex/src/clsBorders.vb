@@ -8,20 +8,12 @@ Public Class clsBorders
     ''' </summary>
     Public ReadOnly Property Height() As Integer
         Get
-            Dim intHeight As Integer
-
-            intHeight = Me.Bottom + Me.Top
-
-            Return intHeight
+            Return Me.Bottom + Me.Top
         End Get
     End Property
     Public ReadOnly Property Width() As Integer
         Get
-            Dim intWidth As Integer
-
-            intWidth = Me.Right + Me.Left
-
-            Return intWidth
+            Return Me.Right + Me.Left
         End Get
     End Property
     Public Sub New()

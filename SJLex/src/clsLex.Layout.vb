@@ -6,7 +6,7 @@ Partial Public Class clsLex
     Public Sub New(ByVal PageFont As Font, ByVal PageSize As SizeF, ByVal Borders As clsBorders)
         Me.colWords = New Collection
         Me.colPages = New Collection
-        Me.mvarRFont = PageFont
+        Me.mvarPageFont = PageFont
         Me.mvarPageSize = PageSize
         Me.mvarBorders = Borders
         Me.SetSentenceSpacing(modConst.DefaultSentenceSpacingPercent)
@@ -31,9 +31,9 @@ Partial Public Class clsLex
         RaiseEvent ProgressString("Laying out pages")
 
         Try
-            If Me.mvarForceRemeasure Or Not PageFont.Equals(Me.mvarRFont) Then blnMeasured = True
+            If Me.mvarForceRemeasure Or Not PageFont.Equals(Me.mvarPageFont) Then blnMeasured = True
 
-            Me.mvarRFont = PageFont
+            Me.mvarPageFont = PageFont
             Me.mvarPageSize = PageSize
             Me.mvarBorders = Borders
             Me.SetSentenceSpacing(SentenceSpacingPercent)

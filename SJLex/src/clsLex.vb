@@ -9,7 +9,7 @@ Partial Public Class clsLex
     Implements IEnumerable
     Private colWords As Collection
     Public colPages As Collection
-    Private mvarRFont As Font
+    Private mvarPageFont As Font
     Private mvarMaxSentenceLength As Single
     Private mvarBorders As clsBorders
     Private mvarPageSize As SizeF
@@ -66,7 +66,7 @@ Partial Public Class clsLex
     End Property
     Public ReadOnly Property PageFont() As Font
         Get
-            Return Me.mvarRFont
+            Return Me.mvarPageFont
         End Get
     End Property
     ''' <summary>
@@ -86,7 +86,6 @@ Partial Public Class clsLex
     ''' </summary>
     Private Function SplitToWords(ByVal strText As String) As Boolean
         Dim cWord As clsWord
-        Dim PrevWord As clsWord
         Dim intPos As Integer
         Dim intSpacePos As Integer
         Dim intCRPos As Integer
@@ -98,7 +97,6 @@ Partial Public Class clsLex
         Dim blnFirstWord As Boolean
         Dim cf As FontStyle
         Dim blnCentered As Boolean
-        Dim sb As StringBuilder
 
         ' New words have no widths yet, so the next layout must measure them.
         Me.mvarForceRemeasure = True
@@ -107,13 +105,11 @@ Partial Public Class clsLex
 
         Try
             Me.colWords.Clear()
-            sb = New StringBuilder
             intPos = 0
             intSpacePos = 0
             intCRPos = 0
             intEndPos = 0
             cWord = New clsWord
-            PrevWord = New clsWord
             strTemp = ""
             cf = FontStyle.Regular
             blnCentered = False
@@ -157,8 +153,6 @@ Partial Public Class clsLex
                 End If
 
                 If intEndPos > 0 Then
-                    PrevWord = cWord
-
                     ' A space is kept on the word (length plus one), but a line feed is not. For
                     ' example, in "the cat" from 0 the space at 3 gives "the ".
                     If blnHasSpace Then
@@ -321,13 +315,13 @@ Partial Public Class clsLex
         Reflow = Me.Reflow(PageFont, Me.mvarPageSize, Me.mvarBorders, Me.mvarSentenceSpacingPercent, Justify)
     End Function
     Public Function Reflow(ByVal PageSize As SizeF, ByVal Justify As Boolean) As Boolean
-        Reflow = Me.Reflow(Me.mvarRFont, PageSize, Me.mvarBorders, Me.mvarSentenceSpacingPercent, Justify)
+        Reflow = Me.Reflow(Me.mvarPageFont, PageSize, Me.mvarBorders, Me.mvarSentenceSpacingPercent, Justify)
     End Function
     Public Function Reflow(ByVal Borders As clsBorders, ByVal Justify As Boolean) As Boolean
-        Reflow = Me.Reflow(Me.mvarRFont, Me.mvarPageSize, Borders, Me.mvarSentenceSpacingPercent, Justify)
+        Reflow = Me.Reflow(Me.mvarPageFont, Me.mvarPageSize, Borders, Me.mvarSentenceSpacingPercent, Justify)
     End Function
     Public Function Reflow(ByVal SentenceSpacingPercent As Short, ByVal Justify As Boolean) As Boolean
-        Reflow = Me.Reflow(Me.mvarRFont, Me.mvarPageSize, Me.mvarBorders, SentenceSpacingPercent, Justify)
+        Reflow = Me.Reflow(Me.mvarPageFont, Me.mvarPageSize, Me.mvarBorders, SentenceSpacingPercent, Justify)
     End Function
     ''' <summary>
     ''' Adds a sentence made of one empty word, flagged EOP.
@@ -359,8 +353,6 @@ Partial Public Class clsLex
         AddPage = cPage
     End Function
     Private Sub SplitSuperLongWords()
-        Dim cWord As clsWord
-
         For i As Integer = 1 To Me.colWords.Count
         Next i
     End Sub
@@ -378,21 +370,21 @@ Partial Public Class clsLex
 
             CurrentStyle = FontStyle.Regular
 
-            f = Me.mvarRFont
+            f = Me.mvarPageFont
 
             For Each cWord In Me.colWords
                 If cWord.Style <> CurrentStyle Then
                     CurrentStyle = cWord.Style
 
-                    If f IsNot Me.mvarRFont Then f.Dispose()
-                    f = New Font(mvarRFont, CurrentStyle)
+                    If f IsNot Me.mvarPageFont Then f.Dispose()
+                    f = New Font(mvarPageFont, CurrentStyle)
                 End If
 
                 ' TextRenderer returns whole pixels, so every width is an integer held in a
                 ' Single.
                 cWord.Width = TextRenderer.MeasureText(cWord.Word.TrimEnd, f).Width
             Next
-            If f IsNot Me.mvarRFont Then f.Dispose()
+            If f IsNot Me.mvarPageFont Then f.Dispose()
 
             MeasureWords = True
         Catch ex As Exception

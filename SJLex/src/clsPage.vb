@@ -37,15 +37,12 @@ Public Class clsPage
     Public Function Text() As String
         Dim sb As New StringBuilder
         Dim cSentence As clsSentence
-        Dim strText As String
 
         For Each cSentence In Me.colSentences
             sb.AppendLine(cSentence.Sentence)
         Next
 
-        strText = sb.ToString()
-
-        Return strText
+        Return sb.ToString()
     End Function
     Public Function GetEnumerator() As System.Collections.IEnumerator Implements System.Collections.IEnumerable.GetEnumerator
         Return colSentences.GetEnumerator()
