@@ -28,16 +28,11 @@ Partial Friend Class frmMain
 
         Try
 
-            ' need to clear the picturebox before
-            ' we dispose of an image (if it's in)
-
-
             With Page(PageIndex)
                 ' A fresh transparent bitmap the size of the client area replaces the page image,
                 ' so the texture background shows through wherever nothing is drawn. A zero width
                 ' or height makes the Bitmap constructor throw, which is logged below.
-                Dim NewBmp As New Bitmap(.ClientRectangle.Width, .ClientRectangle.Height)
-                .Image = NewBmp
+                .Image = New Bitmap(.ClientRectangle.Width, .ClientRectangle.Height)
 
                 .BackgroundImage = picTexture.BackgroundImage
 

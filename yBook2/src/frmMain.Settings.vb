@@ -532,7 +532,7 @@ Private Sub ShowSettings()
     End If
     SetupBook()
     ' A spacing change or a border change needs a new layout; other changes only need a redraw.
-    If CSng(cSettings.sGet("SentenceSpacingPercent", 10)) <> PSpacing Then
+    If cSettings.sGet("SentenceSpacingPercent", 10) <> PSpacing Then
       Reflow()
     ElseIf frm.ChangedBorder Or frm.ChangedSpacing Then
       cBorders = frm.cBorders
@@ -604,8 +604,6 @@ Private Sub CheckForUpdate(SuppressForm As Boolean, Beta As Boolean)
     InstFile = "yBook2Upd.exe"
   End If
   Updater.CheckForUpdate(SuppressForm, VersionLink, DLLink, InstFile, DATAPATH, My.Application.Info.Version.ToString, My.Application.Info.ProductName)
-
-  Exit Sub
 
 End Sub
 
