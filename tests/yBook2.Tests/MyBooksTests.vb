@@ -12,7 +12,8 @@ Public Class MyBooksTests
     End Sub
 
     ''' <summary>
-    ''' Opened three times: a typed folder scanned, previews, the comma on a one-word author, rename
+    ''' Opened three times: first over a saved folder that no longer exists, which lists nothing;
+    ''' a typed folder scanned, previews, the comma on a one-word author, rename
     ''' and Read; the kept folder shown, then Scan of a folder with no subfolders and Read at once,
     ''' which reads the first file listed; Read in an empty folder, which stays open, then closed
     ''' with no choice. The reader takes mouse clicks after each close.
@@ -30,7 +31,7 @@ Public Class MyBooksTests
         End Using
         Dim Flat As String = NewFolder()
         File.WriteAllText(Path.Combine(Flat, "flat.txt"), Paragraphs(30))
-        Dim Nodes As String = "", Files As String = "", Entries As String = "", Preview As String = "", RtfPreview As String = "", Reopened As String = "", Toggled As String = "", Opened As Integer = 0, StayedOpen As Boolean = False
+        Dim Missing As String = Path.Combine(NewFolder(), "gone"), Listed As Integer = -1, Nodes As String = "", Files As String = "", Entries As String = "", Preview As String = "", RtfPreview As String = "", Reopened As String = "", Toggled As String = "", Opened As Integer = 0, StayedOpen As Boolean = False
         Using Watcher As New DialogWatcher(Function(Dialog)
                                                If Not TypeOf Dialog Is Global.yBook2.frmMyBooks Then Return False
                                                Dim Books As Global.yBook2.frmMyBooks = Dialog
@@ -48,6 +49,7 @@ Public Class MyBooksTests
                                                    StayedOpen = Books.Visible
                                                    Return False
                                                End If
+                                               Listed = Books.ListFiles.Items.Count
                                                Books.txtBookPath.Text = Root
                                                Books.cmdScan.PerformClick()
                                                Nodes = String.Join(",", Books.TreeFolders.Nodes.Cast(Of TreeNode).Select(Function(n) n.Text))
@@ -66,8 +68,9 @@ Public Class MyBooksTests
                                                Books.txtExt.Text = "txt"
                                                Books.cmdRename.PerformClick()
                                                Return DialogWatcher.Click(Dialog, "Read")
-                                           End Function), Reader As TestReader = StartReader(New String() {}, "MyBookPath=" & NewFolder())
+                                           End Function), Reader As TestReader = StartReader(New String() {}, "MyBookPath=" & Missing)
             Reader.tsmMyBooks.PerformClick()
+            Assert.Equal(0, Listed)
             Assert.Equal("Austen,Novels,Unsorted Books", Nodes)
             Assert.Equal("first.txt,second.txt", Entries)
             Assert.Equal("emma.txt", Files)

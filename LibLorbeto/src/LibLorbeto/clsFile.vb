@@ -134,9 +134,10 @@ Namespace LibLorbeto.SJFile
 
         ''' <summary>
         ''' Names of the files in Folder (not below it) that match one of the ";"-separated
-        ''' patterns, ignoring case, in name order.
+        ''' patterns, ignoring case, in name order; none for a folder that does not exist.
         ''' </summary>
         Public Sub FillFiles(ByVal Folder As String, ByVal Patterns As String, ByRef Files As clsCollection(Of String))
+            If Not Directory.Exists(Folder) Then Return
             Dim PatternList() As String = Patterns.ToLower.Split(";"c)
             For Each Name As String In Directory.GetFiles(Folder).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f)
                 If PatternList.Any(Function(p) Name.ToLower Like p) Then Files.Add(Name)
